@@ -1,0 +1,56 @@
+Partial Class frmLegs
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtSectorDescription As System.Windows.Forms.TextBox
+    Friend WithEvents txtDirection As System.Windows.Forms.TextBox
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents cmdAllConfirm As System.Windows.Forms.Button
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents txtDraught As System.Windows.Forms.TextBox
+    Friend WithEvents txtDistance As System.Windows.Forms.TextBox
+    Friend WithEvents txtDescription As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents txtNumber As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lblDirectionPassage As System.Windows.Forms.Label
+    Friend WithEvents txtSectorNumber As System.Windows.Forms.TextBox
+    Friend WithEvents txtFixFrequency As System.Windows.Forms.TextBox
+    Friend WithEvents txtCrossChecking As System.Windows.Forms.TextBox
+    Friend WithEvents txtDirectionForGrid As System.Windows.Forms.TextBox
+    Friend WithEvents txtEngineCondition As System.Windows.Forms.TextBox
+    Friend WithEvents txtMaxSpeed As System.Windows.Forms.TextBox
+    Friend WithEvents txtBridgeManning As System.Windows.Forms.TextBox
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents UltraTabPageControl11 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl12 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl13 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents ugdPOI As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents txtPOIName As System.Windows.Forms.TextBox
+    Friend WithEvents utbrPOIOrientation As Infragistics.Win.UltraWinEditors.UltraTrackBar
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents mtxtPOILatitude As Infragistics.Win.UltraWinMaskedEdit.UltraMaskedEdit
+    Friend WithEvents mtxtPOILongitude As Infragistics.Win.UltraWinMaskedEdit.UltraMaskedEdit
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents txtPOIRange As System.Windows.Forms.TextBox
+    Friend WithEvents txtPOILight As System.Windows.Forms.TextBox
+    Friend WithEvents txtPOIRacon As System.Windows.Forms.TextBox
+    Friend WithEvents txtPOIDepth As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents lblPOIRange As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents txtPOIOrientation As System.Windows.Forms.TextBox
+    Friend WithEvents cmdConfirmPOI As System.Windows.Forms.Button
+    Friend WithEvents cmdDeletePOI As System.Windows.Forms.Button
+    Friend WithEvents cmdAddPOI As System.Windows.Forms.Button
+    Friend WithEvents udName As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txRTFParallelIndexing As WSIL_UtilTx.clsRTFEditor
+    Friend WithEvents txRTFPositioning As WSIL_UtilTx.clsRTFEditor
+End Class
