@@ -1,0 +1,7 @@
+<TestFixture>
+Public Class NavcalcTests
+    <Test>
+    Public Sub Placeholder()
+        Assert.Pass()
+    End Sub
+End Class
