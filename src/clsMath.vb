@@ -254,7 +254,7 @@ Public Class clsMath
         iD = Fix(angle)
         iM = angle - iD
         angle = iD
-        iD = Fix(iM * 100)
+        iD = Fix(Math.Round(iM * 100, 9))
         iM = iM * 100 - iD
         ' The remainder is seconds / 100. Example 12.3045: 12 + 30 / 60 + 0.45 / 36 = 12.5125,
         ' since 45 / 3600 = 0.45 / 36. Fix keeps each part's sign, so -12.3045 gives -12.5125.

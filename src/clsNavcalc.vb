@@ -791,6 +791,7 @@ Public Class clsNavcalc
                 objWayPointRow("WPLong") = dCSRL_StartLng
                 objWayPointRow("NextWPCrs") = dCSCrsRL
                 objWayPointRow("NextWPDist") = dCSDistRL
+                objWayPointRow("TotalGoneDist") = objWaypoints.Rows(objWaypoints.Rows.Count - 1)("TotalGoneDist")
                 objWaypoints.Rows.Add(objWayPointRow)
 
                 If Not GCstep(dLatMax, dCSRL_EndLng, dLatArr, dLngArr, dLatMax, dCSRL_EndLng, dLatRLMiddle, dFlatCoef, dSemiDiam, dLngInterv, objWaypoints, sErrMsg) Then
