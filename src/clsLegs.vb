@@ -460,7 +460,7 @@ Public Class clsLegs
             poCommand.CommandText = "INSERT INTO tbl_POI (Type, Name, Latitude, Longitude, Depth, Racon, Light, Range, LegID, Orientation) " & _
                             "VALUES (" & Quote(sType) & ", " & Quote(sName) & ", " & dLatitude.ToString(USFormat) & ", " & _
                             dLongitude.ToString(USFormat) & ", " & _
-                            "@Depth, " & Quote(sRacon) & ", " & Quote(sLight) & ", @Range, " & Quote(sLegID) & ", " & fOrientation.ToString & ")"
+                            "@Depth, " & Quote(sRacon) & ", " & Quote(sLight) & ", @Range, " & Quote(sLegID) & ", " & fOrientation.ToString(USFormat) & ")"
             ' Depth and range go in as typed Float parameters rather than text, so their decimal
             ' separator never reaches the SQL. The names must match @Depth and @Range in the
             ' command text.
@@ -539,7 +539,7 @@ Public Class clsLegs
                 "Racon = " & Quote(sRacon) & ", " & _
                 "Light = " & Quote(sLight) & ", " & _
                 "Range = @Range, " & _
-                 "Orientation = " & fOrientation.ToString & _
+                 "Orientation = " & fOrientation.ToString(USFormat) & _
                  " WHERE ID = " & Quote(sPOI_ID)
             poCommand.Parameters.Add("@Depth", SqlDbType.Float).Value = oDepth
             poCommand.Parameters.Add("@Range", SqlDbType.Float).Value = oRange
