@@ -8,4 +8,4 @@ if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command
 fi
 dotnet build tests/Tests.vbproj -nologo -v q
 export MONO_IOMAP=all
-xvfb-run -a mono ~/.nuget/packages/nunit.consolerunner/3.16.3/tools/nunit3-console.exe tests/bin/Debug/net48/Tests.dll --noresult "$@"
+xvfb-run -a mono tests/bin/Debug/net48/nunit3-console.exe tests/bin/Debug/net48/Tests.dll --inprocess --noresult "$@"

@@ -826,7 +826,7 @@ Public Class frmMain
                     CompilePreviewRTF()
 
                 Case "btnHelp"
-                    Help.ShowHelp(Me, gPath & "\PPMS.chm")
+                    Help.ShowHelp(Me, gsPath & "\PPMS.chm")
 
             End Select
         Catch ex As Exception
@@ -906,7 +906,7 @@ Public Class frmMain
             End If
 
             'Setup the help provider
-            HelpProvider1.HelpNamespace = gPath & "\PPMS.chm"
+            HelpProvider1.HelpNamespace = gsPath & "\PPMS.chm"
             HelpProvider1.SetHelpNavigator(Me, HelpNavigator.TableOfContents)
             HelpProvider1.SetShowHelp(Me, True)
 
