@@ -1,53 +1,16 @@
 Imports System.IO
-Imports System.Reflection
 
 ''' <summary>
 ''' The passage-plan database through clsLegs (J12-J14) and clsChart (J17), each test on a fresh copy of
 ''' the database the build made from the seed. The message boxes the code shows are answered and their
 ''' text kept, so a failing statement shows up as a message.
 ''' </summary>
-<TestFixture, Apartment(ApartmentState.STA), SetCulture("en-US")>
+<TestFixture>
 Public Class DataTests
+    Inherits ProgramFixture
 
-    Private Const EAST_VOYAGE As String = "4c4f3dae-3d47-4cae-9a85-fdce0797cc36"
-    Private Const WEST_VOYAGE As String = "57b9dd38-59aa-4e7d-969e-26d229eb858f"
     Private Const EAST_LEG1 As String = "04d78f72-bf90-4dc4-9d4d-d649516c292d"
     Private Const EAST_LEG3 As String = "b0f13da8-8db1-441b-a3ee-dc246c8befb1"
-
-    Private msDir As String
-    Private mlstShown As List(Of String)
-    Private WithEvents mtmrAnswer As System.Windows.Forms.Timer
-
-    <SetUp>
-    Public Sub CopySeededDatabase()
-        msDir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Directory.CreateDirectory(Path.Combine(msDir, "Data"))
-        File.Copy(Path.Combine(TestContext.CurrentContext.TestDirectory, "Data", "PassPlanMS#1.sdf"), Path.Combine(msDir, "Data", "PassPlanMS#1.sdf"))
-        ' The paths as clsMain forms them
-        gsPath = msDir
-        gsDBPath = gsPath & "\Data\PassPlanMS#1.sdf"
-        gsConnectionString = "Data Source=" + gsDBPath + ";Persist Security Info=True;SSCE:Database Password='" + gsString40 + "';"
-        mlstShown = New List(Of String)
-        mtmrAnswer = New System.Windows.Forms.Timer With {.Interval = 50}
-        mtmrAnswer.Start()
-    End Sub
-
-    <TearDown>
-    Public Sub RemoveCopy()
-        mtmrAnswer.Dispose()
-        Directory.Delete(msDir, True)
-    End Sub
-
-    ' Mono's message box keeps its text in msgbox_text
-    Private Sub mtmrAnswer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mtmrAnswer.Tick
-        For Each oForm As Form In Application.OpenForms
-            If oForm.Modal Then
-                mlstShown.Add(CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm)))
-                oForm.DialogResult = DialogResult.OK
-                Exit For
-            End If
-        Next
-    End Sub
 
     Private Function POIRow(ByVal dsList As DataSet, ByVal sName As String) As DataRow
         Return dsList.Tables("POI").Select("Name = " & Quote(sName))(0)
