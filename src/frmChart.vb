@@ -655,7 +655,7 @@ Public Class frmChart
                 ' for the second line. Each line is offset a fifth of Range to one side and runs
                 ' Range each way. Example: Range 1 nm gives two 2 nm lines, 0.2 nm either side, at
                 ' width 3 (used for Range 0.6 or more).
-                objNautical.Rhumb2(dLat1, dLong1, CSng(oDataRow("Orientation")) - 90.0, dPOIRange / 5, dLat1, dLong1, sErr)
+                objNautical.Rhumb2(dLat1, dLong1, clsMath.Mod360(CSng(oDataRow("Orientation")) - 90.0), dPOIRange / 5, dLat1, dLong1, sErr)
                 ' If the first offset fails, neither line is drawn for this row.
                 If sErr = "" Then
                     objNautical.Rhumb2(dLat1, dLong1, CSng(oDataRow("Orientation")), dPOIRange, dLat2, dLong2, sErr)
@@ -677,7 +677,7 @@ Public Class frmChart
                     dLat1 = clsMath.DMT_DD(CDbl(oDataRow("Latitude")) / 100)
                     dLong1 = clsMath.DMT_DD(CDbl(oDataRow("Longitude")) / 100)
 
-                    objNautical.Rhumb2(dLat1, dLong1, CSng(oDataRow("Orientation")) + 90.0, dPOIRange / 5, dLat1, dLong1, sErr)
+                    objNautical.Rhumb2(dLat1, dLong1, clsMath.Mod360(CSng(oDataRow("Orientation")) + 90.0), dPOIRange / 5, dLat1, dLong1, sErr)
                     If sErr = "" Then
                         objNautical.Rhumb2(dLat1, dLong1, CSng(oDataRow("Orientation")), dPOIRange, dLat2, dLong2, sErr)
                         oGraphicLine(iTmpCt) = New Points(ShapeType.[Line])
