@@ -486,6 +486,7 @@ Partial Public Class frmLegs
         mbIsUpdatingFromDB = True
 
         'Section A - Description
+        txtNumber.Text = ""
         txtDistance.Text = ""
         txtDraught.Text = ""
         txtDescription.Text = ""
@@ -824,8 +825,8 @@ Partial Public Class frmLegs
             cmdDeletePOI.Enabled = False
             Exit Sub
         End If
-        msCurrentSelectedPOI_ID = ugdPOI.ActiveRow.Cells("ID").Value.ToString()
         Call ClearPOIsTAB()
+        msCurrentSelectedPOI_ID = ugdPOI.ActiveRow.Cells("ID").Value.ToString()
         Call FillPOIsFields()
 
         ' Selecting a row discards any pending operation, so the confirm button is greyed back to
@@ -865,7 +866,7 @@ Partial Public Class frmLegs
     End Sub
 
     Private Sub cboPOIType_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
-                                        Handles cboPOIType.TextChanged
+                                        Handles cboPOIType.SelectedIndexChanged
         Dim sPOIName As String = ""
 
         If mbIsUpdatingFromDB Then Exit Sub
@@ -1268,7 +1269,6 @@ Partial Public Class frmLegs
         mtxtPOILatitude.Enabled = True
         mtxtPOILongitude.Enabled = True
 
-        txtNumber.Text = ""
         cboPOIType.Text = ""
         txtPOIName.Text = ""
         mtxtPOILatitude.Text = ""
@@ -1371,8 +1371,8 @@ Partial Public Class frmLegs
             ugdPOI.ActiveRow = ugdPOI.Rows(0)
 
             'Trouble will come if you add a leg before confirming a pending poi
-            msCurrentSelectedPOI_ID = ugdPOI.ActiveRow.Cells("ID").Value.ToString()
             ClearPOIsTAB()
+            msCurrentSelectedPOI_ID = ugdPOI.ActiveRow.Cells("ID").Value.ToString()
             FillPOIsFields()
 
             cmdConfirmPOI.Enabled = False

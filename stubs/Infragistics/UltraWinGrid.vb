@@ -490,8 +490,11 @@ Namespace Infragistics.Win.UltraWinGrid
             ShowTable()
         End Sub
 
-        ' Columns, filter row and rows are built afresh, with no filter and no active row.
+        ' Columns, filter row and rows are built afresh, with no filter and no active row; a column
+        ' of a key shown before keeps its layout (hidden, width, caption, format).
         Private Sub ShowTable()
+            Dim oLaidOut As Dictionary(Of String, UltraGridColumn) = DisplayLayout.Band.ColumnsByKey
+            Dim oKept As UltraGridColumn = Nothing
             mbSyncing = True
             moActiveRow = Nothing
             MyBase.Rows.Clear()
@@ -501,9 +504,9 @@ Namespace Infragistics.Win.UltraWinGrid
             DisplayLayout.Band = New UltraGridBand(Me)
             If moTable IsNot Nothing Then
                 For Each oDataColumn As DataColumn In moTable.Columns
-                    Dim oGridColumn As New DataGridViewTextBoxColumn() With {.Name = oDataColumn.ColumnName, .HeaderText = oDataColumn.ColumnName, .SortMode = DataGridViewColumnSortMode.NotSortable}
-                    Columns.Add(oGridColumn)
-                    DisplayLayout.Band.ColumnsByKey.Add(oDataColumn.ColumnName, New UltraGridColumn(oGridColumn))
+                    If Not oLaidOut.TryGetValue(oDataColumn.ColumnName, oKept) Then oKept = New UltraGridColumn(New DataGridViewTextBoxColumn() With {.Name = oDataColumn.ColumnName, .HeaderText = oDataColumn.ColumnName, .SortMode = DataGridViewColumnSortMode.NotSortable})
+                    Columns.Add(oKept.GridColumn)
+                    DisplayLayout.Band.ColumnsByKey.Add(oDataColumn.ColumnName, oKept)
                 Next
                 If DisplayLayout.Override.FilterUIType = FilterUIType.FilterRow Then Rows.FilterRowShown = AddRow(Nothing)
                 For Each oDataRow As DataRow In moTable.Rows
@@ -557,6 +560,13 @@ Namespace Infragistics.Win.UltraWinGrid
                 oGridRow.Height = iHeight
             Next
             mbSyncing = False
+        End Sub
+
+        ' The DataGridView makes its first row current when its handle is made: the active row stays.
+        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+            mbSyncing = True
+            MyBase.OnHandleCreated(e)
+            ShowActiveRow()
         End Sub
 
         ' A click or a key that moves to another row makes it the active row.
