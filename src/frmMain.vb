@@ -211,6 +211,8 @@ Public Class frmMain
             objPrintPreviewDialog.SetDesktopBounds(Me.Left, Me.Top, Me.Width, Me.Height)
             objPrintPreviewDialog.AutoScaleMode = Windows.Forms.AutoScaleMode.None
             objPrintPreviewDialog.Document = objPrintDocument
+            ' Mono's print dialog leaves the document printing on the printer: the preview makes the pages
+            objPrintDocument.PrintController = New System.Drawing.Printing.PreviewPrintController
             objPrintPreviewDialog.PrintPreviewControl.AutoZoom = False
             objPrintPreviewDialog.PrintPreviewControl.Zoom = 1
             objPrintPreviewDialog.ShowDialog()

@@ -150,11 +150,14 @@ Namespace TXTextControl
         End Function
 
         ''' <summary>
-        ''' Inserts the clipboard's image at the selection. Under Mono the clipboard says it holds an
-        ''' image but hands back none: the operation has failed, and is reported as .NET reports it.
+        ''' Inserts the clipboard's image at the selection. Mono's X11 clipboard says it holds an image
+        ''' but hands none back through the X selection, so the image is read where Mono keeps it
+        ''' (XplatUIX11.Clipboard); with none there the operation has failed, as .NET reports it.
         ''' </summary>
         Public Shadows Sub Paste()
             Dim objPicture As Drawing.Image = Clipboard.GetImage()
+            Dim objStore As Object = Type.GetType("System.Windows.Forms.XplatUIX11, System.Windows.Forms")?.GetField("Clipboard", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+            If objPicture Is Nothing AndAlso objStore IsNot Nothing Then objPicture = objStore.GetImage()
             If objPicture Is Nothing Then Throw New Runtime.InteropServices.ExternalException("Requested Clipboard operation did not succeed.")
             mobjImages.Add(New Image(objPicture), HorizontalAlignment.Left, -1, ImageInsertionMode.DisplaceCompleteLines)
         End Sub
