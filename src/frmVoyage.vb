@@ -440,25 +440,25 @@ Public Class frmVoyage
         "Click on the Voyage Legs icon to view/edit your passage plan.", "Voyage Selected", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
     End Sub
 
-    Private Sub cboSelectExisting_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cboSelectExisting.MouseClick
+    Private Sub cboSelectExisting_MouseClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboSelectExisting.MouseClick, cboSelectExisting.DropDown
         ClearForm()
         cmdVoyageSelect.Enabled = True
         cmdVoyageSelect.BackColor = Color.Yellow
     End Sub
 
-    Private Sub cboDeleteExisting_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cboDeleteExisting.MouseClick
+    Private Sub cboDeleteExisting_MouseClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboDeleteExisting.MouseClick, cboDeleteExisting.DropDown
         ClearForm()
         cmdVoyageDelete.Enabled = True
         cmdVoyageDelete.BackColor = Color.Yellow
     End Sub
 
-    Private Sub cboExportExisting_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cboExportExisting.MouseClick
+    Private Sub cboExportExisting_MouseClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboExportExisting.MouseClick, cboExportExisting.DropDown
         ClearForm()
         cmdVoyageExport.Enabled = True
         cmdVoyageExport.BackColor = Color.Yellow
     End Sub
 
-    Private Sub cboCreateGroup_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cboDefaultDirection.MouseClick, cboExistingVoyage.MouseClick
+    Private Sub cboCreateGroup_MouseClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboDefaultDirection.MouseClick, cboExistingVoyage.MouseClick, cboDefaultDirection.DropDown, cboExistingVoyage.DropDown
         ClearForm()
         cmdVoyageCreate.Enabled = True
         cmdVoyageCreate.BackColor = Color.Yellow
