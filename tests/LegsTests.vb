@@ -99,6 +99,11 @@ Public Class LegsTests
         ' Typed in the note's editor
         Legs.utabLegs.Tabs("Security").Selected = True
         Legs.txRTFSecurity.Controls(0).Text = "Security watch from Tanjung Piai."
+        ' A whole note typed over: selected from its start to its end, then typed
+        Legs.utabLegs.Tabs("Current").Selected = True
+        Dim rtbCurrent As RichTextBox = CType(Legs.txRTFCurrent.Controls(0), RichTextBox)
+        rtbCurrent.Select(0, rtbCurrent.TextLength)
+        rtbCurrent.SelectedText = "Tidal stream; report to VTS"
         Assert.AreEqual(Color.Yellow, Legs.cmdAllConfirm.BackColor)
         Legs.cmdAllConfirm.PerformClick()
 
@@ -106,13 +111,14 @@ Public Class LegsTests
         Assert.AreEqual(sLegID, gsCurrentSelectedLegID)
         Assert.AreEqual("Port Dickson to Tanjung Piai by the lane", Legs.ugdLegs.Rows(1).Cells("Description").Text)
         Assert.IsTrue(Legs.ugdLegs.DisplayLayout.Bands(0).Columns("ID").Hidden)
-        Assert.AreEqual("Security watch from Tanjung Piai.", Legs.ugdLegs.Rows(1).Cells("Security").Text.Trim())
+        Assert.AreEqual("Security watch from Tanjung Piai.", Legs.ugdLegs.Rows(1).Cells("Security").Text)
         Assert.AreEqual("12 kn", Legs.txtMaxSpeed.Text)
-        Assert.AreEqual("Security watch from Tanjung Piai.", Legs.txRTFSecurity.RTF_TextOnly.Trim())
+        Assert.AreEqual("Security watch from Tanjung Piai.", Legs.txRTFSecurity.RTF_TextOnly)
         Dim oLeg As New clsLegs
         oLeg.LegDetailsRead(sLegID)
         StringAssert.StartsWith("{\rtf", oLeg.Security)
-        Assert.AreEqual("Tidal stream up to 2 kn along the lane.", Legs.txRTFCurrent.RTF_TextOnly.Trim())
+        Assert.AreEqual("Tidal stream; report to VTS", Legs.txRTFCurrent.RTF_TextOnly)
+        Assert.AreEqual("Tidal stream; report to VTS", Legs.ugdLegs.Rows(1).Cells("TheCurrent").Text)
         Assert.IsEmpty(mlstShown)
     End Sub
 

@@ -55,14 +55,15 @@ Namespace WSIL_UtilTx
         End Sub
 
         ''' <summary>
-        ''' Returns the content as RTF. Mono reads the \par that ends the RichTextBox's RTF as one more
-        ''' empty line, so it is dropped and a note keeps its length through load and save. A stylesheet
+        ''' Returns the content as RTF. Mono reads a \par that closes the RichTextBox's RTF as one more
+        ''' empty line, so it is dropped and a note keeps its length through load and save; a note whose
+        ''' whole text was typed over has none, and a \pard or a \par within the text stays. A stylesheet
         ''' holding the default paragraph font goes before the generator group, where frmLegs' "Add
         ''' Heading 2" adds its style.
         ''' </summary>
         Public Sub RTF_SaveAsRTF(ByRef sRTF As String)
             sRTF = mrtbEditor.Rtf
-            If sRTF.LastIndexOf("\par") >= 0 Then sRTF = sRTF.Remove(sRTF.LastIndexOf("\par"), 4)
+            sRTF = System.Text.RegularExpressions.Regex.Replace(sRTF, "\\par(?=\s*}\s*$)", "")
             sRTF = sRTF.Replace("{\*\generator", "{\stylesheet{\s0 Normal;}{\*\cs10\additive Default Paragraph Font;}}{\*\generator")
         End Sub
 
