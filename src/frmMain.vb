@@ -153,8 +153,8 @@ Public Class frmMain
             Dim objPrintDialog As New PrintDialog
             objPrintDialog.Document = objPrintDocument
             objPrintDialog.UseEXDialog = True
-            objPrintDialog.AllowSomePages = True
             objPrintDialog.AllowCurrentPage = False
+            objPrintDialog.AllowSomePages = True
             objPrintDialog.AllowPrintToFile = False
             objPrintDialog.PrinterSettings.FromPage = 1
             ' txPreview.Pages is read only after PreviewVoyageDetails has filled the control, so

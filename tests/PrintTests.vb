@@ -22,8 +22,9 @@ Public Class PrintTests
         "Current" & vbLf & "Tidal stream up to 2 kn along the lane." & vbLf & "Security" & vbLf & "-" & vbLf & _
         "Contingencies" & vbLf & "-" & vbLf & "Other" & vbLf & "-" & vbLf
 
-    ' The printer picked in the print dialog, and the pages of the preview as shown (Nothing: no preview)
+    ' The printer and the pages (0: all) picked in the print dialog, and the pages of the preview as shown (Nothing: no preview)
     Private msPrinter As String
+    Private miFromPage, miToPage As Integer
     Private mlstPages As List(Of Bitmap)
 
     Private Function CallMain(ByVal sMethod As String, ByVal ParamArray objArgs() As Object) As Object
@@ -37,9 +38,11 @@ Public Class PrintTests
     End Function
 
     ' The Print tool past the menu: frmMain_Load's business layer is there, its licence check never run
-    Private Sub Print(ByVal sPrinter As String)
+    Private Sub Print(ByVal sPrinter As String, Optional ByVal iFromPage As Integer = 0, Optional ByVal iToPage As Integer = 0)
         GetType(frmMain).GetField("mobjBLMain", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(mobjMain, New clsMain)
         msPrinter = sPrinter
+        miFromPage = iFromPage
+        miToPage = iToPage
         mlstPages = Nothing
         mobjAnswerOther = AddressOf AnswerPrint
         CallMain("CompilePreviewRTF")
@@ -63,9 +66,17 @@ Public Class PrintTests
             End With
             oForm.Close()
         Else
-            ' The print dialog: the printer picked, then OK
-            Dim objPrinter As ComboBox = oForm.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control)).OfType(Of ComboBox).First()
-            objPrinter.SelectedItem = msPrinter
+            ' The print dialog: the printer and the pages (from, to) picked, then OK
+            Dim objControls As List(Of Control) = oForm.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control)).ToList()
+            objControls.OfType(Of ComboBox).First().SelectedItem = msPrinter
+            ' The Pages choice as a user picks it, not while it is greyed out, then its range
+            Dim objPages As RadioButton = objControls.OfType(Of RadioButton).First(Function(c) c.Text = "Pa&ges")
+            If miFromPage > 0 AndAlso objPages.Enabled Then
+                objPages.PerformClick()
+                Dim objRange As List(Of TextBox) = objControls.OfType(Of TextBox).ToList()
+                objRange(0).Text = CStr(miFromPage)
+                objRange(1).Text = CStr(miToPage)
+            End If
             oForm.AcceptButton.PerformClick()
         End If
     End Sub
@@ -81,8 +92,15 @@ Public Class PrintTests
         Return False
     End Function
 
+    Private Function Png(ByVal objPage As Bitmap) As Byte()
+        Using objStream As New MemoryStream
+            objPage.Save(objStream, Imaging.ImageFormat.Png)
+            Return objStream.ToArray()
+        End Using
+    End Function
+
     <Test>
-    Public Sub Print_CompilesTheVoyageWithAChartPerLegAndPreviewsEveryPage()
+    Public Sub Print_CompilesTheVoyageWithAChartPerLegAndPreviewsThePagesChosen()
         StartScreens()
         Print("OfficeLaser")
 
@@ -111,6 +129,11 @@ Public Class PrintTests
         Assert.AreEqual(mobjMain.txPreview.Pages, mlstPages.Count)
         Assert.That(mlstPages.Count, [Is].GreaterThanOrEqualTo(sHeadings.Length))
         Assert.IsTrue(mlstPages.All(AddressOf HasText))
+
+        ' Pages 2 to 3 chosen in the dialog: just those in the preview
+        Dim lstAll As List(Of Bitmap) = mlstPages
+        Print("OfficeLaser", 2, 3)
+        Assert.AreEqual({Png(lstAll(1)), Png(lstAll(2))}, mlstPages.Select(AddressOf Png).ToArray())
     End Sub
 
     <Test>
