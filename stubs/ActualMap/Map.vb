@@ -279,7 +279,6 @@ Namespace ActualMap.Windows
             Dim sRadius As Single = objSymbol.Size / 2.0F
             Using objPath As New Drawing2D.GraphicsPath, objBrush As New SolidBrush(Color.FromArgb(iAlpha, objSymbol.FillColor)), objPen As New Pen(Color.FromArgb(iAlpha, objSymbol.LineColor))
                 Select Case objSymbol.PointStyle
-                    Case PointStyle.Circle : objPath.AddEllipse(objAt.X - sRadius, objAt.Y - sRadius, 2 * sRadius, 2 * sRadius)
                     Case PointStyle.Square : objPath.AddRectangle(New RectangleF(objAt.X - sRadius, objAt.Y - sRadius, 2 * sRadius, 2 * sRadius))
                     Case PointStyle.Diamond : objPath.AddPolygon({New PointF(objAt.X, objAt.Y - sRadius), New PointF(objAt.X + sRadius, objAt.Y), New PointF(objAt.X, objAt.Y + sRadius), New PointF(objAt.X - sRadius, objAt.Y)})
                     Case PointStyle.PentagonStar
@@ -295,7 +294,7 @@ Namespace ActualMap.Windows
         ''' </summary>
         Private Sub DrawLabel(ByVal g As Graphics, ByVal sText As String, ByVal objFont As Font, ByVal objAt As PointF, ByVal eAlign As StringAlignment)
             If String.IsNullOrEmpty(sText) Then Exit Sub
-            Dim eStyle As FontStyle = CType(If(objFont.Bold, FontStyle.Bold, 0) Or If(objFont.Italic, FontStyle.Italic, 0) Or If(objFont.Underline, FontStyle.Underline, 0) Or If(objFont.StrikeThrough, FontStyle.Strikeout, 0), FontStyle)
+            Dim eStyle As FontStyle = If(objFont.Bold, FontStyle.Bold, FontStyle.Regular)
             Using objSystemFont As New System.Drawing.Font(objFont.Name, CSng(objFont.Size), eStyle), objPath As New Drawing2D.GraphicsPath,
                   objFormat As New StringFormat With {.Alignment = eAlign, .LineAlignment = StringAlignment.Center}
                 ' A layout box wide enough for any label, around the anchor or after it

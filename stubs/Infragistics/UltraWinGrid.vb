@@ -42,7 +42,6 @@ Namespace Infragistics.Win.UltraWinGrid
     End Enum
 
     Public Enum FilterUIType
-        [Default]
         FilterRow
     End Enum
 
@@ -103,8 +102,6 @@ Namespace Infragistics.Win.UltraWinGrid
 
     Public Class UltraGridOverride
         Private ReadOnly moGrid As UltraGrid
-        Private meCellMultiLine As DefaultableBoolean
-        Private miDefaultRowHeight As Integer
 
         Public Property AllowColMoving As AllowColMoving
         Public Property AllowColSizing As AllowColSizing
@@ -139,20 +136,18 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Public Property CellMultiLine As DefaultableBoolean
             Get
-                Return meCellMultiLine
+                Return If(moGrid.DefaultCellStyle.WrapMode = DataGridViewTriState.True, DefaultableBoolean.True, DefaultableBoolean.False)
             End Get
             Set(value As DefaultableBoolean)
-                meCellMultiLine = value
                 moGrid.DefaultCellStyle.WrapMode = If(value = DefaultableBoolean.True, DataGridViewTriState.True, DataGridViewTriState.NotSet)
             End Set
         End Property
 
         Public Property DefaultRowHeight As Integer
             Get
-                Return miDefaultRowHeight
+                Return moGrid.RowTemplate.Height
             End Get
             Set(value As Integer)
-                miDefaultRowHeight = value
                 moGrid.SetRowHeights(value)
             End Set
         End Property
@@ -436,7 +431,6 @@ Namespace Infragistics.Win.UltraWinGrid
     Public Class UltraGrid
         Inherits DataGridView
 
-        Private moDataSource As Object
         Private moTable As DataTable
         Private moActiveRow As UltraGridRow
         Private mbSyncing As Boolean
@@ -461,11 +455,10 @@ Namespace Infragistics.Win.UltraWinGrid
         ' A DataSet shows its first table; clearing that table empties the grid.
         Public Shadows Property DataSource As Object
             Get
-                Return moDataSource
+                Return moTable?.DataSet
             End Get
             Set(value As Object)
                 Dim oDataSet As DataSet = TryCast(value, DataSet)
-                moDataSource = value
                 If moTable IsNot Nothing Then RemoveHandler moTable.TableCleared, AddressOf Table_Cleared
                 moTable = If(oDataSet IsNot Nothing AndAlso oDataSet.Tables.Count > 0, oDataSet.Tables(0), Nothing)
                 If moTable IsNot Nothing Then AddHandler moTable.TableCleared, AddressOf Table_Cleared
@@ -508,7 +501,7 @@ Namespace Infragistics.Win.UltraWinGrid
                     Columns.Add(oKept.GridColumn)
                     DisplayLayout.Band.ColumnsByKey.Add(oDataColumn.ColumnName, oKept)
                 Next
-                If DisplayLayout.Override.FilterUIType = FilterUIType.FilterRow Then Rows.FilterRowShown = AddRow(Nothing)
+                Rows.FilterRowShown = AddRow(Nothing)
                 For Each oDataRow As DataRow In moTable.Rows
                     If oDataRow.RowState <> DataRowState.Deleted Then Rows.List.Add(AddRow(oDataRow))
                 Next

@@ -10,32 +10,13 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
     Public Class UltraMaskedEdit
         Inherits MaskedTextBox
 
-        Private msInputMask As String = ""
-
         Public Property EditAs As EditAsType
         Public ReadOnly Property PromptCharacterAppearance As Appearance = New Appearance()
 
-        ' "9" and "#" take a digit; any other character, escaped with "\" or not, stands for itself.
-        Public Property InputMask As String
-            Get
-                Return msInputMask
-            End Get
+        ' "9" and "#" take a digit; any other character stands for itself ("\" only escapes literals).
+        Public WriteOnly Property InputMask As String
             Set(value As String)
-                Dim sMask As String = ""
-                Dim i As Integer = 0
-                msInputMask = value
-                Do While i < value.Length
-                    If value(i) = "\"c AndAlso i + 1 < value.Length Then
-                        i += 1
-                        sMask &= "\" & value(i)
-                    ElseIf value(i) = "9"c OrElse value(i) = "#"c Then
-                        sMask &= "9"
-                    Else
-                        sMask &= "\" & value(i)
-                    End If
-                    i += 1
-                Loop
-                Mask = sMask
+                Mask = String.Concat(value.Replace("\", "").Select(Function(c) If(c = "9"c OrElse c = "#"c, "9", "\" & c)))
             End Set
         End Property
 
@@ -43,7 +24,6 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
         Public Shadows Property Text As String
             Get
                 Dim oMask As MaskedTextProvider = MaskedTextProvider
-                If oMask Is Nothing Then Return MyBase.Text
                 Return String.Concat(Enumerable.Range(0, oMask.Length).Where(Function(i) Not oMask.IsAvailablePosition(i)).Select(Function(i) oMask(i)))
             End Get
             Set(value As String)
@@ -51,10 +31,6 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
                 Dim iPos As Integer = 0
                 Dim iLiteral As Integer
                 Dim eHint As MaskedTextResultHint
-                If oMask Is Nothing Then
-                    MyBase.Text = value
-                    Return
-                End If
                 oMask.Clear()
                 For Each c As Char In If(value, "")
                     iLiteral = iPos

@@ -124,15 +124,13 @@ Namespace Infragistics.Win.UltraWinToolbars
     Public Class UltraToolbarsDockArea
         Inherits Panel
 
-        Private meDockedPosition As DockedPosition
         Private moToolbarsManager As UltraToolbarsManager
 
         Public Property DockedPosition As DockedPosition
             Get
-                Return meDockedPosition
+                Return CType(Dock, DockedPosition)
             End Get
             Set(value As DockedPosition)
-                meDockedPosition = value
                 Dock = CType(value, DockStyle)
             End Set
         End Property
@@ -186,7 +184,7 @@ Namespace Infragistics.Win.UltraWinToolbars
                 Dim oStrip As New ToolStrip() With {.Dock = DockStyle.Fill, .GripStyle = ToolStripGripStyle.Hidden, .Text = oToolbar.Text}
                 For Each oTool As ToolBase In oToolbar.Tools
                     Dim oItem As ToolStripItem
-                    If Tools.Contains(oTool.Key) Then oTool.moSharedProps = Tools(oTool.Key).SharedProps
+                    oTool.moSharedProps = Tools(oTool.Key).SharedProps
                     If TypeOf oTool Is ButtonTool Then
                         oItem = New ToolStripButton() With {.TextImageRelation = TextImageRelation.ImageAboveText}
                         AddHandler oItem.Click, Sub() RaiseEvent ToolClick(Me, New ToolClickEventArgs(oTool))

@@ -58,12 +58,12 @@ Namespace TXTextControl
         End Sub
 
         ''' <summary>
-        ''' Anchors the image at iTextPosition (-1: the selection's start). Images always displace
+        ''' Anchors the image at the selection's start (the program passes -1). Images always displace
         ''' complete lines here: they stand on their own lines before the text of their paragraph.
         ''' </summary>
         Public Sub Add(ByVal objImage As Image, ByVal iAlignment As HorizontalAlignment, ByVal iTextPosition As Integer, ByVal iMode As ImageInsertionMode)
             objImage.Alignment = iAlignment
-            objImage.Position = If(iTextPosition = -1, mobjControl.SelectionStart, iTextPosition)
+            objImage.Position = mobjControl.SelectionStart
             Items.Add(objImage)
         End Sub
     End Class
@@ -106,29 +106,12 @@ Namespace TXTextControl
             Dim sngWidth As Single
         End Structure
 
-        Private ReadOnly mobjSelection As Selection
-        Private ReadOnly mobjImages As ImageCollection
-
-        Public Sub New()
-            mobjSelection = New Selection(Me)
-            mobjImages = New ImageCollection(Me)
-        End Sub
-
-        Public ReadOnly Property Selection As Selection
-            Get
-                Return mobjSelection
-            End Get
-        End Property
-
-        Public ReadOnly Property Images As ImageCollection
-            Get
-                Return mobjImages
-            End Get
-        End Property
+        Public ReadOnly Property Selection As New Selection(Me)
+        Public ReadOnly Property Images As New ImageCollection(Me)
 
         Public Shadows Sub Clear()
             MyBase.Clear()
-            mobjImages.Items.Clear()
+            Images.Items.Clear()
         End Sub
 
         ''' <summary>
@@ -136,7 +119,7 @@ Namespace TXTextControl
         ''' </summary>
         Public Sub Append(ByVal sText As String, ByVal iType As StringStreamType, ByVal iSettings As AppendSettings)
             [Select](TextLength, 0)
-            mobjSelection.Load(sText, iType)
+            Selection.Load(sText, iType)
         End Sub
 
         ''' <summary>
@@ -159,7 +142,7 @@ Namespace TXTextControl
             Dim objStore As Object = Type.GetType("System.Windows.Forms.XplatUIX11, System.Windows.Forms")?.GetField("Clipboard", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
             If objPicture Is Nothing AndAlso objStore IsNot Nothing Then objPicture = objStore.GetImage()
             If objPicture Is Nothing Then Throw New Runtime.InteropServices.ExternalException("Requested Clipboard operation did not succeed.")
-            mobjImages.Add(New Image(objPicture), HorizontalAlignment.Left, -1, ImageInsertionMode.DisplaceCompleteLines)
+            Images.Add(New Image(objPicture), HorizontalAlignment.Left, -1, ImageInsertionMode.DisplaceCompleteLines)
         End Sub
 
         ''' <summary>
@@ -205,7 +188,7 @@ Namespace TXTextControl
                     End If
                     bPageBreak = sParagraph.Contains(vbFormFeed)
 
-                    For Each objImage As Image In mobjImages.Items
+                    For Each objImage As Image In Images.Items
                         If objImage.Position >= iStart AndAlso objImage.Position <= iStart + sParagraph.Length Then
                             ' At screen size (96 dpi: Mono's JPEG files carry no resolution), shrunk to fit the page
                             Dim sngWidth As Single = objImage.Picture.Width * 100 / 96

@@ -22,14 +22,9 @@ Namespace WSIL_UtilTx
         ''' </summary>
         Public Property RTF_IsShowingToolbars As Boolean
 
-        Public Property RTF_TextOnly As String
-            Get
-                Return mrtbEditor.Text
-            End Get
+        Public WriteOnly Property RTF_TextOnly As String
             Set(ByVal value As String)
-                mbIsLoading = True
-                mrtbEditor.Text = value
-                mbIsLoading = False
+                RTF_LoadAsRTF(value)
             End Set
         End Property
 
