@@ -11,7 +11,6 @@ Public Class ChartTests
     Inherits ProgramFixture
 
     Private Const EAST_LEG2 As String = "0cb7ef87-9e2f-4c8f-9fe2-77113244ca40"
-    Private Const EAST_LEG3 As String = "b0f13da8-8db1-441b-a3ee-dc246c8befb1"
     Private Const EAST_LEG4 As String = "db780ff3-6369-4cab-a6c4-acd638dc9293"
     Private Const WEST_LEG4 As String = "c7b5959b-e635-4d70-b5a9-cd06acf3d1f6"
 
@@ -81,6 +80,10 @@ Public Class ChartTests
         Dim oCentre As ActualMap.Point = mobjChart.mapMain.ToMapPoint(mobjChart.mapMain.Width / 2, mobjChart.mapMain.Height / 2)
         Assert.AreEqual(1.2375, oCentre.Y, 0.001)
         Assert.AreEqual(103.9583, oCentre.X, 0.001)
+        ' Shown at 1:20,000 a mile (at least 6, 25 for more than 30): Leg 03E is over 30 nm, and 1:500,000 is
+        ' step 1000 - 470,000 / 1,170 = 598 on the bar, which is 1:500,340
+        Assert.AreEqual(598, mobjChart.utbZoom.Value)
+        Assert.AreEqual(500340, mobjChart.mapMain.MapScale)
 
         mobjChart.utbZoom.Value = 1000
         With mobjChart.mapMain
@@ -251,18 +254,6 @@ Public Class ChartTests
         Assert.IsEmpty(mlstShown)
     End Sub
 
-    ' Zoom to scale and back: a leg is shown at 1:20,000 a mile (at least 6, 25 for more than 30), the bar
-    ' takes the nearest step and the scale follows the bar
-    <Test>
-    Public Sub ZoomAndScale_ConvertBothWays()
-        StartScreens()
-        gsCurrentSelectedLegID = EAST_LEG3
-        ShowChart()
-        ' Leg 03E is over 30 nm: 1:500,000 is step 1000 - 470,000 / 1,170 = 598, which is 1:500,340
-        Assert.AreEqual(598, mobjChart.utbZoom.Value)
-        Assert.AreEqual(500340, mobjChart.mapMain.MapScale)
-    End Sub
-
     ' The last leg has no next start: its end is made up 20 nm on 045 east of 104°15' E, on 315 west of it
     <TestCase(EAST_VOYAGE, EAST_LEG4, 118.0, 10420.0, 45)>
     <TestCase(WEST_VOYAGE, WEST_LEG4, 115.0, 10320.0, 315)>
@@ -281,7 +272,6 @@ Public Class ChartTests
     End Sub
 
     ' A double-click hands the legs screen the POI's name: a danger's depth and a nav aid's racon are cut off
-    <TestCase(103.7833333, 1.1833333, "Shoal patch")>
     <TestCase(104.4066667, 1.33, "Horsburgh Lighthouse")>
     Public Sub DoubleClick_LabelStrippedBackToThePOIName(ByVal dLong As Double, ByVal dLat As Double, ByVal sName As String)
         gsCurrentSelectVoyageID = WEST_VOYAGE

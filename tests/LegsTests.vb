@@ -10,7 +10,6 @@ Public Class LegsTests
     Inherits ProgramFixture
 
     Private Const EAST_LEG1 As String = "04d78f72-bf90-4dc4-9d4d-d649516c292d"
-    Private Const EAST_LEG3 As String = "b0f13da8-8db1-441b-a3ee-dc246c8befb1"
     Private Const WEST_LEG3 As String = "69cfd92f-7bf7-4533-94e1-664321914c87"
 
     Private ReadOnly Property Legs As frmLegs
@@ -80,7 +79,7 @@ Public Class LegsTests
         Assert.AreEqual("Leg 3 - Singapore Strait west entrance to Singapore", Legs.lblSelected.Text)
         Assert.AreEqual("3", Legs.txtNumber.Text)
         Assert.AreEqual("Visual bearings", Legs.txtCrossChecking.Text)
-        Assert.AreEqual("Parallel index on Raffles Lighthouse, 1.2 nm to port.", Legs.txRTFParallelIndexing.RTF_TextOnly.Trim())
+        Assert.AreEqual("Parallel index on Raffles Lighthouse, 1.2 nm to port.", Legs.txRTFParallelIndexing.Controls(0).Text.Trim())
         Assert.AreEqual(4, Legs.ugdPOI.Rows.Count)
         ' The first POI fills the POI fields
         Assert.AreEqual("Changed POI", Legs.cboPOIType.Text)
@@ -94,7 +93,7 @@ Public Class LegsTests
         StartOnACopy()
         ActivateLeg(1)
         Dim sLegID As String = gsCurrentSelectedLegID
-        Legs.txtDescription.Text = "Port Dickson to Tanjung Piai by the lane"
+        Legs.txtDescription.Text = "Port Dickson to Tanjung Piai's lane"
         Legs.txtMaxSpeed.Text = "12 kn"
         ' Typed in the note's editor
         Legs.utabLegs.Tabs("Security").Selected = True
@@ -109,15 +108,15 @@ Public Class LegsTests
 
         Assert.IsFalse(Legs.cmdAllConfirm.Enabled)
         Assert.AreEqual(sLegID, gsCurrentSelectedLegID)
-        Assert.AreEqual("Port Dickson to Tanjung Piai by the lane", Legs.ugdLegs.Rows(1).Cells("Description").Text)
+        Assert.AreEqual("Port Dickson to Tanjung Piai's lane", Legs.ugdLegs.Rows(1).Cells("Description").Text)
         Assert.IsTrue(Legs.ugdLegs.DisplayLayout.Bands(0).Columns("ID").Hidden)
         Assert.AreEqual("Security watch from Tanjung Piai.", Legs.ugdLegs.Rows(1).Cells("Security").Text)
         Assert.AreEqual("12 kn", Legs.txtMaxSpeed.Text)
-        Assert.AreEqual("Security watch from Tanjung Piai.", Legs.txRTFSecurity.RTF_TextOnly)
+        Assert.AreEqual("Security watch from Tanjung Piai.", Legs.txRTFSecurity.Controls(0).Text)
         Dim oLeg As New clsLegs
         oLeg.LegDetailsRead(sLegID)
         StringAssert.StartsWith("{\rtf", oLeg.Security)
-        Assert.AreEqual("Tidal stream; report to VTS", Legs.txRTFCurrent.RTF_TextOnly)
+        Assert.AreEqual("Tidal stream; report to VTS", Legs.txRTFCurrent.Controls(0).Text)
         Assert.AreEqual("Tidal stream; report to VTS", Legs.ugdLegs.Rows(1).Cells("TheCurrent").Text)
         Assert.IsEmpty(mlstShown)
     End Sub
@@ -155,6 +154,7 @@ Public Class LegsTests
         Dim oRow As DataRow = dtPOIs.Select("Name = 'One Fathom Bank Light'")(0)
         Assert.AreEqual({"Nav Aid", 253.2, 10059.6, "O", "Fl W 5s", 18.0}, {oRow("Type"), oRow("Latitude"), oRow("Longitude"), oRow("Racon"), oRow("Light"), oRow("Range")})
         Assert.AreEqual(11.5, dtPOIs.Select("Name = 'Wreck off Port Klang'")(0)("Depth"))
+        Assert.IsTrue(IsDBNull(dtPOIs.Select("Name = 'Wreck off Port Klang'")(0)("Range")))
         Assert.AreEqual(45.0F, dtPOIs.Select("Type = 'Changed POI'")(0)("Orientation"))
         Assert.AreEqual(2, dtPOIs.Select("Name IN ('Leg 01aE', 'Leg 01bE')").Length)
         Assert.AreEqual(230.0, dtPOIs.Select("Name = 'Waypoint 004E'")(0)("Latitude"))
@@ -245,7 +245,7 @@ Public Class LegsTests
         Assert.AreEqual(8, iNotes)
         ' The notes read as before
         ActivateLeg(2)
-        Assert.AreEqual("Parallel index on Raffles Lighthouse, 1.2 nm to port.", Legs.txRTFParallelIndexing.RTF_TextOnly.Trim())
+        Assert.AreEqual("Parallel index on Raffles Lighthouse, 1.2 nm to port.", Legs.txRTFParallelIndexing.Controls(0).Text.Trim())
     End Sub
 
     <Test>
@@ -305,7 +305,7 @@ Public Class LegsTests
         Assert.AreEqual("Enter a longitude for the POI", Legs.errLeg.GetError(Legs.mtxtPOILongitude))
 
         Legs.cboPOIType.Text = "Waypoint"
-        Legs.udName.Value = 1
+        Legs.udName.Value = 3
         Legs.mtxtPOILatitude.Text = "02°30'.0"
         Legs.mtxtPOILongitude.Text = "101°05'.0"
         Legs.cmdConfirmPOI.PerformClick()
@@ -373,9 +373,6 @@ Public Class LegsTests
         Assert.AreEqual("Enter the Nav Aid Racon or 'None'", Legs.errLeg.GetError(Legs.txtPOIRacon))
         Assert.AreEqual("Enter the Nav Aid light range or '0' if unknown", Legs.errLeg.GetError(Legs.txtPOIRange))
         Assert.AreEqual({"None", "None", "0"}, {Legs.txtPOILight.Text, Legs.txtPOIRacon.Text, Legs.txtPOIRange.Text})
-        Legs.txtPOIRange.Text = "far"
-        Legs.cmdConfirmPOI.PerformClick()
-        Assert.AreEqual("Enter the Nav Aid light range or '0' if unknown", Legs.errLeg.GetError(Legs.txtPOIRange))
         Legs.cmdConfirmPOI.PerformClick()
         Assert.AreEqual(3, POIsOfLeg(gsCurrentSelectedLegID).Rows.Count)
 

@@ -12,6 +12,7 @@ Public MustInherit Class ProgramFixture
 
     Protected Const EAST_VOYAGE As String = "4c4f3dae-3d47-4cae-9a85-fdce0797cc36"
     Protected Const WEST_VOYAGE As String = "57b9dd38-59aa-4e7d-969e-26d229eb858f"
+    Protected Const EAST_LEG3 As String = "b0f13da8-8db1-441b-a3ee-dc246c8befb1"
 
     Protected msDir As String
     ' The texts of the message boxes shown, in order

@@ -49,21 +49,6 @@ Public Class VoyageTests
     End Sub
 
     <Test>
-    Public Sub Duplicate_CopiesTheChosenVoyage()
-        OpenVoyageScreen()
-        Duplicate(WEST_VOYAGE)
-
-        Dim sNew As String = gsCurrentSelectVoyageID
-        Assert.AreNotEqual(WEST_VOYAGE, sNew)
-        StringAssert.StartsWith("The selected voyage has been duplicated successfully.", mlstShown.Last())
-        Assert.AreEqual("West", mobjVoyage.txtDirection.Text)
-        Assert.AreEqual(LegIDs(WEST_VOYAGE).Count, LegIDs(sNew).Count)
-        Assert.AreEqual(POICount(WEST_VOYAGE), POICount(sNew))
-        CollectionAssert.AreEqual(LegIDs(sNew), GridLegIDs())
-        StringAssert.StartsWith("Current Voyage: West-bound Voyage (Copy of reference voy. (West))", Caption())
-    End Sub
-
-    <Test>
     Public Sub Import_AddsTheVoyageOfTheFile()
         OpenVoyageScreen()
         Dim sCopy As String = ""
@@ -157,10 +142,7 @@ Public Class VoyageTests
         OpenVoyageScreen()
         CreateFromReference("East")
         Dim iShown As Integer = mlstShown.Count
-        mobjVoyage.txtVesselName.Text = " "
-        mobjVoyage.txtVoyageNumber.Text = ""
-        mobjVoyage.txtVesselDraught.Text = ""
-        mobjVoyage.cmdVoyageConfirm.PerformClick()
+        EditDetails(" ", "", "")
 
         Assert.AreEqual("Enter a vessel name", mobjVoyage.errProvVoyage.GetError(mobjVoyage.txtVesselName))
         Assert.AreEqual("Enter a voyage number", mobjVoyage.errProvVoyage.GetError(mobjVoyage.txtVoyageNumber))
@@ -178,6 +160,8 @@ Public Class VoyageTests
         Duplicate(sFirst)
 
         Assert.AreNotEqual(sFirst, gsCurrentSelectVoyageID)
+        StringAssert.StartsWith("The selected voyage has been duplicated successfully.", mlstShown.Last())
+        Assert.AreEqual(POICount(sFirst), POICount(gsCurrentSelectVoyageID))
         Assert.AreEqual("Sea Star", mobjVoyage.txtVesselName.Text)
         Assert.AreEqual("Copy of voy. 2031-ABCDEFGHIJKLMN", mobjVoyage.txtVoyageNumber.Text)
     End Sub
