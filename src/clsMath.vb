@@ -357,8 +357,9 @@ Public Class clsMath
             Exit Sub
         End If
         r = Math.Sqrt(x * x + y * y)
-        ' TH is the arg() angle, counter-clockwise from the x axis.
-        TH = clsMath.arg(x, y)
+        ' The arg() angle, counter-clockwise from the x axis, is turned into the azimuth, clockwise
+        ' from north, as PolRec2D takes it. Example: x = 10, y = 0 gives TH = 90.
+        TH = TrigAzi(clsMath.arg(x, y))
     End Sub
 
     Public Shared Sub PolRec3D(ByVal r As Double, ByVal l As Double, ByVal g As Double, ByRef x As Double, ByRef y As Double, ByRef z As Double)
@@ -577,7 +578,7 @@ Public Class clsMath
         '               KeysLine: (input) The first dimension table.
         '               KeysCol: (input) The second dimension table.
         '               KeyL, KeyC: (input) Key values for the tables KeysLine(), KeysCol() respectively.
-        ' Returns:      The interpolated value.
+        ' Returns:      The interpolated value, or 123456789 when a key is outside its table.
         Dim i, iL0, iL1, iC0, iC1, k0, k1, LR, CR As Integer
         Dim fVal0, fVal1 As Double
         iL0 = 0 : iL1 = f.GetUpperBound(0)
@@ -604,6 +605,8 @@ Public Class clsMath
         Next
         If KeyC = KeysCol(iC1) Then CR = iC1 : k1 = iC1 : bOk = True
         If Not bOk Then dErr = 123456789
+        ' A key outside its table gives the error value
+        If dErr <> 0 Then Return dErr
         ' Get the 2 temporary interpolated values on the columns
         If CR = k1 Then
             fVal0 = f(LR, CR)
@@ -923,7 +926,6 @@ Public Class clsMath
         Dim mA(n, n) As Double
         Dim mJ(n, n) As Double
         Dim mT(n, n) As Double
-        k = 1
         dH = 0.000001
         ' Jacobian by finite differences
         For i = 1 To n
@@ -941,6 +943,7 @@ Public Class clsMath
         clsMatrix.MultiplyMatrixVector(mA, dV, dStep)
         clsMatrix.MultiplyNumVector(-1.0, dStep, dStep)
         clsMatrix.AddVector(v_X, dStep, v_X)
+        k = 1
         Do While k <= iMax_Iter
             clsMatrix.CopyVector(dV, dW)
             For i = 1 To n

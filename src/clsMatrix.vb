@@ -667,15 +667,17 @@ Public Class clsMatrix
                 MultiplyMatrix(MWHILG, v_d, MDHG, 2)
                 'Solution of the least square  problem with a matrix of weights
                 OverDetLeastSquare(mm_T, MDHG, v_X)
-                'Reevaluation of the residuals
-                ComputeErrVect(m_A, v_d, v_X, v_r)
                 TransposeMatrix(mm_T, MtHCD)
                 MultiplyMatrix(MWHILG, v_r, MRLG, 2)
                 MultiplyMatrix(MtHCD, MRLG, MtDMUN, 2)
-                ' MtDMUN = T^T W^(1/2) r = A^T W r, the gradient of the weighted sum of squares.
-                ' Its element 0 is never written after the ReDim, so it stays zero and does not
-                ' affect the norm.
+                ' MtDMUN = T^T W^(1/2) r = A^T W r, the gradient of the weighted sum of squares at
+                ' the residuals the weights came from, taken before they are reevaluated: at the new
+                ' solution it would be zero by construction. It vanishes once the solution stops
+                ' moving. Its element 0 is never written after the ReDim, so it stays zero and does
+                ' not affect the norm.
                 MRdMD = NormVector(MtDMUN)
+                'Reevaluation of the residuals
+                ComputeErrVect(m_A, v_d, v_X, v_r)
                 rRow = rRow + 1
             Loop Until MRdMD < 1.0E-03 Or rRow > 1000
             ' rRow grows after each pass, so at most 1001 passes run. Exceeding that returns

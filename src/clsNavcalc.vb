@@ -137,6 +137,7 @@ Public Class clsNavcalc
             mdFctLng2 = dG2
             mdFctDistance = dDist
             dCRS = clsMath.RootAuto(AddressOf FctCRS, dCRS, 0.001, 0, 360, True, 1.0E-08, 1000, True, bErrOnRoot, sErrMsg)
+            If bErrOnRoot Then Return False
             ' FctCRS hands mdFctLat2 to Rhumb2 by reference, and Rhumb2 converts it to radians and
             ' back on each call. Both targets are set again so the distance search compares
             ' against the original arrival position.
@@ -1067,7 +1068,7 @@ SuiteCalcs:
         Dim dFirstDistance As Double
         Dim dMedian As Double
 
-        If IsLngEqual(Ga, Gb) Then
+        If IsLatEqual(La, Lb) And IsLngEqual(Ga, Gb) Then
             GCdist = 0
             Exit Function
         End If

@@ -310,10 +310,10 @@ Public Class frmVoyage
 
 
         ElseIf optExisting.Checked Then
-            If cboSelectExisting.Text = "" Then
+            If cboExistingVoyage.Text = "" Then
                 MessageBox.Show("Please select the voyage to duplicate.", "Voyage?", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
-                If CopyVoyage(cboSelectExisting.SelectedValue.ToString, sNewVoyID) Then
+                If CopyVoyage(cboExistingVoyage.SelectedValue.ToString, sNewVoyID) Then
                     '  Reset the current Voyage
                     gsCurrentSelectVoyageID = sNewVoyID
                     ReadVoyage(gsCurrentSelectVoyageID)
@@ -551,6 +551,7 @@ Public Class frmVoyage
         Dim bResult As Boolean = True
         Dim sqlConn As New SqlCeConnection
         Dim sqlComm As New SqlCeCommand
+        Dim sLastDraught As String = msVesselDraught
 
         bDraughtHasChanged = False
         Try
@@ -598,6 +599,8 @@ Public Class frmVoyage
 
         Catch ex As Exception
             MessageBox.Show("Error updating voyage data for ID: " & sVoyageID & vbCrLf & ex.Message, "Error accessing the database", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            ' The draught may not be written: the next Confirm compares with the one before
+            msVesselDraught = sLastDraught
             bResult = False
         Finally
             sqlConn.Close()
@@ -714,17 +717,13 @@ Public Class frmVoyage
 
                     ' Now that we have al the information in a dataset, write it away
                     ' as compressed XML in a file.
-                    Dim fs As IO.FileStream
-                    Dim df As System.IO.Compression.DeflateStream
-
                     dsVoyage.RemotingFormat = SerializationFormat.Xml
 
-                    fs = New IO.FileStream(sFilePath, IO.FileMode.Create, IO.FileAccess.Write)
-                    df = New System.IO.Compression.DeflateStream(fs, IO.Compression.CompressionMode.Compress, False)
-                    dsVoyage.WriteXml(df, XmlWriteMode.WriteSchema)
-                    df.Close()
-                    fs.Close()
-                    fs = Nothing
+                    ' The streams are closed even when the write fails
+                    Using fs As New IO.FileStream(sFilePath, IO.FileMode.Create, IO.FileAccess.Write), _
+                          df As New System.IO.Compression.DeflateStream(fs, IO.Compression.CompressionMode.Compress, False)
+                        dsVoyage.WriteXml(df, XmlWriteMode.WriteSchema)
+                    End Using
                 Else
                     MessageBox.Show("The selected voyage doesn't contain any leg information. It cannot be exported." & vbCrLf & "The Voyage ID is: " & sVoyageID, "Error exporting the voyage", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
@@ -752,14 +751,14 @@ Public Class frmVoyage
     ''' </summary>
     Private Function ImportVoyage(ByVal sFilePath As String, ByRef dsVoyageImported As DataSet) As Boolean
         Try
-            ' Read the compressed voyage data from the file.
-            Dim df As System.IO.Compression.DeflateStream
-            Dim fs As New IO.FileStream(sFilePath, IO.FileMode.Open, IO.FileAccess.Read)
-
-            df = New System.IO.Compression.DeflateStream(fs, IO.Compression.CompressionMode.Decompress, False)
-            dsVoyageImported.RemotingFormat = SerializationFormat.Xml
-            dsVoyageImported = New DataSet
-            dsVoyageImported.ReadXml(df, XmlReadMode.ReadSchema)
+            ' Read the compressed voyage data from the file; the streams are closed even when
+            ' the file cannot be read.
+            Using fs As New IO.FileStream(sFilePath, IO.FileMode.Open, IO.FileAccess.Read), _
+                  df As New System.IO.Compression.DeflateStream(fs, IO.Compression.CompressionMode.Decompress, False)
+                dsVoyageImported.RemotingFormat = SerializationFormat.Xml
+                dsVoyageImported = New DataSet
+                dsVoyageImported.ReadXml(df, XmlReadMode.ReadSchema)
+            End Using
             ' The imported rows must be inserted as new rows
             For Each dtImported As DataTable In dsVoyageImported.Tables
                 For Each dtrImported As DataRow In dtImported.Rows
@@ -769,9 +768,6 @@ Public Class frmVoyage
                     If dtrImported.RowState = DataRowState.Unchanged Then dtrImported.SetAdded()
                 Next
             Next
-            df.Close()
-            fs.Close()
-            fs = Nothing
             Return True
         Catch
             Return False
@@ -802,11 +798,13 @@ Public Class frmVoyage
         Try
             ' Get the existing data for the voyage only.
             sqlConn.ConnectionString = gsConnectionString
-            sqlConn.Open()
             sqlComm.CommandType = Data.CommandType.Text
             sqlComm.Connection = sqlConn
 
             Using scope As New TransactionScope
+                ' Opened inside the scope, so the connection takes part in its transaction: the
+                ' rows written are rolled back unless the scope completes.
+                sqlConn.Open()
 
                 ' Get the voyages and prepare the builder & table adapter.
                 sqlComm.CommandText = _

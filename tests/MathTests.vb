@@ -38,6 +38,21 @@ Public Class MathTests
         Assert.AreEqual(80.0, clsMath.Mod90(100), 0.000000001)
         Assert.AreEqual(-80.0, clsMath.Mod90(-100), 0.000000001)
     End Sub
+
+    <Test>
+    Public Sub PolarAndRectangular_TakeAndGiveAnAzimuth()
+        ' Azimuth 90 is due east, and back; (-3, -4) lies south-west at 180 + atan(3 / 4).
+        Dim x, y, r, TH As Double
+        clsMath.PolRec2D(10, 90, x, y)
+        Assert.AreEqual(10.0, x, 0.000000001)
+        Assert.AreEqual(0.0, y, 0.000000001)
+        clsMath.RecPol2D(x, y, r, TH)
+        Assert.AreEqual(10.0, r, 0.000000001)
+        Assert.AreEqual(90.0, TH, 0.000000001)
+        clsMath.RecPol2D(-3, -4, r, TH)
+        Assert.AreEqual(5.0, r, 0.000000001)
+        Assert.AreEqual(216.869898, TH, 0.000001)
+    End Sub
 #End Region
 
 #Region "J26 Numerics"
@@ -111,6 +126,9 @@ Public Class MathTests
         Assert.AreEqual(3.25, clsMath.InterpoLinTable(m_F, v_L, v_C, 0.5, 5.5), 0.000000001)
         Assert.AreEqual(11.0, clsMath.InterpoLinTable(m_F, v_L, v_C, 1, 10), 0.000000001)
         Assert.AreEqual(42.0, clsMath.InterpoLinTable(m_F, v_L, v_C, 2, 20), 0.000000001)
+        ' A key outside its table gives the error value, not a value of the table's edge
+        Assert.AreEqual(123456789.0, clsMath.InterpoLinTable(m_F, v_L, v_C, 2.5, 10))
+        Assert.AreEqual(123456789.0, clsMath.InterpoLinTable(m_F, v_L, v_C, 1, -5))
     End Sub
 #End Region
 

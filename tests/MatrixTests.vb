@@ -40,4 +40,25 @@ Public Class MatrixTests
         Assert.That(m_S, NUnit.Framework.Is.EqualTo(New Double(,) {{0, 0, 0}, {0, 2, 3}, {0, 0, Math.Sqrt(5)}}).Within(0.000000001))
     End Sub
 
+    ''' <summary>
+    ''' y = 1 + 2 x at x = 0 to 10 but for 51 in place of 21 at x = 10. From the residuals of the ordinary
+    ''' fit (-3.09 + 3.36 x) the reweighting runs until the outlier's biweight is 0 and the line is exact.
+    ''' </summary>
+    <Test>
+    Public Sub OverDetLeastSquareWeighted_ReweightsUntilTheOutlierIsLeftOut()
+        Dim m_A(11, 2) As Double, v_d(11) As Double
+        For i As Integer = 1 To 11
+            m_A(i, 1) = 1 : m_A(i, 2) = i - 1 : v_d(i) = 1 + 2 * (i - 1)
+        Next
+        v_d(11) = 51
+        Dim v_X(2) As Double, v_r(11) As Double, v_W() As Double = Nothing
+        Assert.IsTrue(clsMatrix.OverDetLeastSquare(m_A, v_d, v_X))
+        clsMatrix.ComputeErrVect(m_A, v_d, v_X, v_r)
+        Assert.IsTrue(clsMatrix.OverDetLeastSquareWeighted(m_A, v_d, v_r, v_X, v_W))
+        Assert.AreEqual(1.0, v_X(1), 0.000001)
+        Assert.AreEqual(2.0, v_X(2), 0.000001)
+        Assert.AreEqual(0.0, v_W(11))
+        Assert.AreEqual(-30.0, v_r(11), 0.000001)
+    End Sub
+
 End Class

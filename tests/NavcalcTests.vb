@@ -19,7 +19,7 @@ Public Class NavcalcTests
 #Region "J23 Rhumb line"
     ''' <summary>
     ''' 01°12' N 103°48' E to 02°54' N 101°12' E: dPsi = 0.0296866, dLong = -0.0453786 rad,
-    ''' course 303.020435; meridian arc 1.2 to 2.9 = 101.4405 nm, / cos(course) = 186.260496 nm.
+    ''' course 303.020435; meridian arc 1.2 to 2.9 = 101.50044 nm, / cos(course) = 186.260496 nm.
     ''' </summary>
     <Test>
     Public Sub Rhumb1_GivesCourseAndDistanceOfTheEllipsoidalRhumbLine()
@@ -162,6 +162,8 @@ Public Class NavcalcTests
         Dim dLat1 As Double = -(37 + 57 / 60 + 3.7203 / 3600), dLng1 As Double = 144 + 25 / 60 + 29.5244 / 3600
         Dim dLat2 As Double = -(37 + 39 / 60 + 10.1561 / 3600), dLng2 As Double = 143 + 55 / 60 + 35.3839 / 3600
         Assert.AreEqual(29.682652, mobjNav.GCdist(dLat1, dLng1, dLat2, dLng2, 0, 0), 0.0005)
+        ' Along a meridian the geodesic is the meridian arc: 1°12' N to 2°54' N is 101.50044 nm.
+        Assert.AreEqual(101.50044, mobjNav.GCdist(1.2, 103.8, 2.9, 103.8, 0, 0), 0.005)
     End Sub
 
     ''' <summary>

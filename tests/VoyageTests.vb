@@ -109,6 +109,11 @@ Public Class VoyageTests
         ' The end date follows a start date set after it
         mobjVoyage.udatStartVoyage.Value = New Date(2031, 3, 4)
         Assert.AreEqual(New Date(2031, 3, 4), mobjVoyage.udatEndVoyage.Value)
+        ' A first Confirm fails with the database away; the next one still rewrites the legs
+        File.Move(Path.Combine(msDir, "Data", "PassPlanMS#1.sdf"), Path.Combine(msDir, "away.sdf"))
+        mobjVoyage.cmdVoyageConfirm.PerformClick()
+        StringAssert.StartsWith("Error updating voyage data for ID: " & sCopy, mlstShown.Last())
+        File.Move(Path.Combine(msDir, "away.sdf"), Path.Combine(msDir, "Data", "PassPlanMS#1.sdf"))
         mobjVoyage.cmdVoyageConfirm.PerformClick()
 
         Assert.AreEqual("The voyage details have been updated.", mlstShown.Last())
@@ -178,6 +183,28 @@ Public Class VoyageTests
         CollectionAssert.AreEqual({"The voyage is already in the database.", "Unable to import the file '" & sFile & "'."}, mlstShown.Skip(mlstShown.Count - 2))
         Assert.AreEqual(iLegs, Query("SELECT ID FROM tbl_LEGS").Rows.Count)
         Assert.AreEqual(1, Query("SELECT ID FROM tbl_VOYAGES WHERE ID = @ID", sCopy).Rows.Count)
+    End Sub
+
+    <Test>
+    Public Sub Import_AFileWhoseLegsAreInTheDatabase_LeavesNoPartOfItsVoyage()
+        OpenVoyageScreen()
+        CreateFromReference("East")
+        Dim sFile As String = Path.Combine(msDir, "copy.dat")
+        Export(sFile, gsCurrentSelectVoyageID)
+        ' The file given another voyage ID: its legs and POIs still clash with the copy's
+        Dim dsFile As New DataSet, sOther As String = Guid.NewGuid().ToString()
+        Using fs As New FileStream(sFile, FileMode.Open), df As New Compression.DeflateStream(fs, Compression.CompressionMode.Decompress)
+            dsFile.ReadXml(df, XmlReadMode.ReadSchema)
+        End Using
+        dsFile.Tables("SelectedVoyage").Rows(0)("ID") = New Guid(sOther)
+        Using fs As New FileStream(sFile, FileMode.Create), df As New Compression.DeflateStream(fs, Compression.CompressionMode.Compress)
+            dsFile.WriteXml(df, XmlWriteMode.WriteSchema)
+        End Using
+        Import(sFile)
+
+        StringAssert.StartsWith("Error adding voyage data for ID: " & sOther, mlstShown(mlstShown.Count - 2))
+        Assert.AreEqual("Unable to import the file '" & sFile & "'.", mlstShown.Last())
+        Assert.AreEqual(0, Query("SELECT ID FROM tbl_VOYAGES WHERE ID = @ID", sOther).Rows.Count)
     End Sub
 
     <Test>
