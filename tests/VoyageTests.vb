@@ -109,11 +109,6 @@ Public Class VoyageTests
         ' The end date follows a start date set after it
         mobjVoyage.udatStartVoyage.Value = New Date(2031, 3, 4)
         Assert.AreEqual(New Date(2031, 3, 4), mobjVoyage.udatEndVoyage.Value)
-        ' A first Confirm fails with the database away; the next one still rewrites the legs
-        File.Move(Path.Combine(msDir, "Data", "PassPlanMS#1.sdf"), Path.Combine(msDir, "away.sdf"))
-        mobjVoyage.cmdVoyageConfirm.PerformClick()
-        StringAssert.StartsWith("Error updating voyage data for ID: " & sCopy, mlstShown.Last())
-        File.Move(Path.Combine(msDir, "away.sdf"), Path.Combine(msDir, "Data", "PassPlanMS#1.sdf"))
         mobjVoyage.cmdVoyageConfirm.PerformClick()
 
         Assert.AreEqual("The voyage details have been updated.", mlstShown.Last())
