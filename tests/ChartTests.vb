@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' The chart screen (J17-J20) built as frmMain_Load builds it and shown as frmMain's Chart button shows it,
+''' The chart screen built as frmMain_Load builds it and shown as frmMain's Chart button shows it,
 ''' driven by its controls: the zoom bar, the tool bar's buttons and the mouse on the map.
 ''' </summary>
 <TestFixture>
@@ -69,7 +69,7 @@ Public Class ChartTests
     End Function
 #End Region
 
-    ' J17: leg lines with their names, the waypoint track with its rhumb bearing and distance, the chart
+    ' Leg lines with their names, the waypoint track with its rhumb bearing and distance, the chart
     ' correction's lines, the nav aids, dangers and waypoints, centred half-way along the selected leg
     <Test>
     Public Sub Chart_DrawsTheVoyageCentredOnTheSelectedLeg()
@@ -99,7 +99,7 @@ Public Class ChartTests
         Assert.IsEmpty(mlstShown)
     End Sub
 
-    ' J18: the slider and the mouse wheel (a notch is 10 steps, the bar runs 0-1000) set the scale shown
+    ' The slider and the mouse wheel (a notch is 10 steps, the bar runs 0-1000) set the scale shown
     <Test>
     Public Sub Zoom_BySliderAndWheel_ScaleInTheStatusBar()
         StartScreens()
@@ -115,7 +115,7 @@ Public Class ChartTests
         Assert.AreEqual("Scale: 1/1,200,000", mobjChart.statusZoom.Text)
     End Sub
 
-    ' J18: zoom full brings every chart into view
+    ' Zoom full brings every chart into view
     <Test>
     Public Sub ZoomFull_ShowsAllTheCharts()
         StartScreens()
@@ -130,7 +130,7 @@ Public Class ChartTests
         End With
     End Sub
 
-    ' J18: the position under the pointer
+    ' The position under the pointer
     <Test>
     Public Sub Pointer_PositionInTheStatusBar()
         StartScreens()
@@ -140,7 +140,7 @@ Public Class ChartTests
         Assert.AreEqual("Pos: 01°12'.5 N, 103°51'.0 E", mobjChart.statusPosition.Text)
     End Sub
 
-    ' J18: the W block's overlay while the pointer rests over its area, the E block's when it goes on there,
+    ' The W block's overlay while the pointer rests over its area, the E block's when it goes on there,
     ' neither out at sea
     <Test>
     Public Sub BlockOverlays_ShowWhileThePointerIsOverTheirArea()
@@ -165,7 +165,7 @@ Public Class ChartTests
         Assert.IsTrue(ChangedBox(iChart, Drawn()).IsEmpty)
     End Sub
 
-    ' J18: a click on the tip shows the next; the tips turn by themselves while the pointer is on the map
+    ' A click on the tip shows the next; the tips turn by themselves while the pointer is on the map
     <Test>
     Public Sub Tips_NextOnClickAndInTurnWhileOverTheMap()
         StartScreens()
@@ -180,7 +180,7 @@ Public Class ChartTests
         Assert.AreEqual("Use the cross with arrows icon to pan the chart", mobjChart.lblChartUseTip.Text)
     End Sub
 
-    ' J19: the pan tool drags the chart with the pointer; the centre tool brings the clicked point to the middle
+    ' The pan tool drags the chart with the pointer; the centre tool brings the clicked point to the middle
     <Test>
     Public Sub PanAndCentreTools_MoveTheChart()
         StartScreens()
@@ -202,7 +202,7 @@ Public Class ChartTests
         End With
     End Sub
 
-    ' J19: the distance tool's total and its last leg's rhumb bearing and distance, until a right-click
+    ' The distance tool's total and its last leg's rhumb bearing and distance, until a right-click
     <Test>
     Public Sub DistanceTool_ShowsTheTotalAndTheLastLegsRhumbBearingAndDistance()
         StartScreens()
@@ -225,7 +225,7 @@ Public Class ChartTests
         Assert.AreEqual("", mobjChart.statusDistance.Text)
     End Sub
 
-    ' J19: the eraser hides the POIs, a second click brings them back
+    ' The eraser hides the POIs, a second click brings them back
     <Test>
     Public Sub ClearShapes_HidesThePOIsThenShowsThemAgain()
         StartScreens()
@@ -240,7 +240,7 @@ Public Class ChartTests
         Assert.Greater(mobjChart.mapMain.GetLayerIndex("Nav Aid"), -1)
     End Sub
 
-    ' J20: a double-click on a danger opens the legs screen on its leg
+    ' A double-click on a danger opens the legs screen on its leg
     <Test>
     Public Sub DoubleClickOnAPOI_OpensTheLegsScreenAtItsLeg()
         StartScreens()

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' The legs screen (J12-J16) as frmMain builds it, driven by its controls on a fresh copy of the
+''' The legs screen as frmMain builds it, driven by its controls on a fresh copy of the
 ''' database. Editing needs a voyage of the user's own: a copy of the East-bound reference voyage made
 ''' by frmVoyage's copy function.
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J25 angle units and J26 numerics (clsMath). Packed forms: DMS is DD.MMSS (12.3045 = 12°30'45''),
+''' Angle units and numerics (clsMath). Packed forms: DMS is DD.MMSS (12.3045 = 12°30'45''),
 ''' DMT is DD.MMm (12.3075 = 12°30.75'). The failure paths are called with DisplayError False, as
 ''' the message box would wait for an answer.
 ''' </summary>
@@ -12,7 +12,7 @@ Public Class MathTests
         Return v_X(1) - 2 * v_X(2)
     End Function
 
-#Region "J25 Angle units"
+#Region "Angle units"
     <Test>
     Public Sub DegreeConversions_DMSAndDMT()
         ' 12.5125° = 12° 30.75' = 12° 30' 45''.
@@ -55,7 +55,7 @@ Public Class MathTests
     End Sub
 #End Region
 
-#Region "J26 Numerics"
+#Region "Numerics"
     <Test>
     Public Sub Root_FindsTheRootOfTheGivenFunction()
         Assert.AreEqual(Math.Sqrt(2), clsMath.Root(Function(x) x * x - 2, 1, 2), 0.000000001)

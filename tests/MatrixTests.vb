@@ -1,5 +1,5 @@
 ''' <summary>
-''' J27 matrices and least squares (clsMatrix). Every routine indexes from 1; row, column and
+''' Matrices and least squares (clsMatrix). Every routine indexes from 1; row, column and
 ''' element 0 are ignored.
 ''' </summary>
 <TestFixture>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J23 rhumb-line and J24 great-circle sailing through clsNavcalc. Positions in decimal degrees,
+''' Rhumb-line and great-circle sailing through clsNavcalc. Positions in decimal degrees,
 ''' distances in nautical miles on WGS84 (a = 6378137 m / 1852 = 3443.9185 nm, f = 1/298.257223563)
 ''' unless a call passes its own ellipsoid. References were computed apart from the library: the
 ''' rhumb line from the isometric latitude psi = ln tan(45 + lat/2) + e/2 ln((1 - e sin lat)/(1 + e sin lat)),
@@ -16,7 +16,7 @@ Public Class NavcalcTests
         mobjNav = New clsNavcalc
     End Sub
 
-#Region "J23 Rhumb line"
+#Region "Rhumb line"
     ''' <summary>
     ''' 01°12' N 103°48' E to 02°54' N 101°12' E: dPsi = 0.0296866, dLong = -0.0453786 rad,
     ''' course 303.020435; meridian arc 1.2 to 2.9 = 101.50044 nm, / cos(course) = 186.260496 nm.
@@ -122,7 +122,7 @@ Public Class NavcalcTests
     End Sub
 #End Region
 
-#Region "J24 Great circle"
+#Region "Great circle"
     ''' <summary>
     ''' 01°12' N 103°48' E to 35° N 140° E by Vincenty: 2860.3443 nm, initial course 41.00942, sin of
     ''' the equator azimuth 0.656040, C = 0.00047837; the longitude period of a geodesic is

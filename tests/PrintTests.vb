@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
-''' J21 print: the passage plan compiled into txPreview, the printer rule of the print dialog and the
-''' preview's pages; J22 help file. The print dialog stands in the way of the Print tool, so
+''' Print: the passage plan compiled into txPreview, the printer rule of the print dialog and the
+''' preview's pages; the help file. The print dialog stands in the way of the Print tool, so
 ''' CompilePreviewRTF and PreviewVoyageDetails are called by reflection; frmWait, the print dialog and the
 ''' preview are answered as a user would. Needs the local CUPS queues of build-and-test.sh: OfficeLaser
 ''' (the default) and PDF-Writer.

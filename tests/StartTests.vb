@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' J1-J4, the start: frmMain shown as the program shows it (its Load builds the screens and runs the
+''' The start: frmMain shown as the program shows it (its Load builds the screens and runs the
 ''' licence check, whose unlock dialog is refused), the window position kept between starts, the About
 ''' box and the e-book screen. Each Load converts the charts' limits again and the close stores the window
 ''' position, so both are put back after each test.

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J25 positions as text (clsUI). The masks use the culture's decimal separator, so the culture
+''' Positions as text (clsUI). The masks use the culture's decimal separator, so the culture
 ''' is fixed. "DMT" values are degrees and minutes packed as DD.MMm: 01°12'.5 is 1.125.
 ''' </summary>
 <TestFixture, SetCulture("en-US")>

@@ -2,7 +2,7 @@ Imports System.Data.SqlServerCe
 Imports System.IO
 
 ''' <summary>
-''' J5-J11, the Voyage screen (frmVoyage), built as frmMain.SelectMenu("btnVoyage") builds it and
+''' The Voyage screen (frmVoyage), built as frmMain.SelectMenu("btnVoyage") builds it and
 ''' driven by its controls. After each job the toolbar caption and the legs grid follow the current
 ''' voyage. The Open and Save dialogs are answered as a user does, with a file in the test's folder.
 ''' </summary>
