@@ -15,10 +15,7 @@ Public Class clsDocumentInfo
 
     Friend Property DocTitle() As String
         Get
-            ' Returning through a local gives the same result as returning the field directly, as
-            ' DocP does.
-            Dim sTemp As String = m_strDocTitle
-            Return sTemp
+            Return m_strDocTitle
         End Get
         Set(ByVal value As String)
             m_strDocTitle = value
@@ -26,8 +23,7 @@ Public Class clsDocumentInfo
     End Property
     Friend Property DocFilename() As String
         Get
-            Dim sTemp As String = m_strFilename
-            Return sTemp
+            Return m_strFilename
         End Get
         Set(ByVal value As String)
             m_strFilename = value
@@ -43,8 +39,7 @@ Public Class clsDocumentInfo
     End Property
     Friend Property DocAuthor() As String
         Get
-            Dim sTemp As String = m_strAuthor
-            Return sTemp
+            Return m_strAuthor
         End Get
         Set(ByVal value As String)
             m_strAuthor = value
@@ -52,8 +47,7 @@ Public Class clsDocumentInfo
     End Property
     Friend Property DocSubject() As String
         Get
-            Dim sTemp As String = m_strSubject
-            Return sTemp
+            Return m_strSubject
         End Get
         Set(ByVal value As String)
             m_strSubject = value
@@ -61,8 +55,7 @@ Public Class clsDocumentInfo
     End Property
     Friend Property DocIndex() As String
         Get
-            Dim sTemp As String = m_strIndex
-            Return sTemp
+            Return m_strIndex
         End Get
         Set(ByVal value As String)
             m_strIndex = value
@@ -73,8 +66,7 @@ Public Class clsDocumentInfo
     ''' </summary>
     Friend Property DocNumPages() As String
         Get
-            Dim sTemp As String = m_strNumPages
-            Return sTemp
+            Return m_strNumPages
         End Get
         Set(ByVal value As String)
             m_strNumPages = value
@@ -82,8 +74,7 @@ Public Class clsDocumentInfo
     End Property
     Friend Property DocNodeKey() As String
         Get
-            Dim sTemp As String = m_strNodeKey
-            Return sTemp
+            Return m_strNodeKey
         End Get
         Set(ByVal value As String)
             m_strNodeKey = value
