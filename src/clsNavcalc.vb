@@ -51,7 +51,7 @@ Public Class clsNavcalc
                            ByRef dCRS As Double, ByRef dDist As Double, ByRef sErrMsg As String, _
                            ByVal dFlatCoef As Double, ByVal dSemiDiam As Double) As Boolean
 
-        Dim dNbNMpLat, dDiffMP, dDiffLng As Double
+        Dim dDiffMP, dDiffLat, dDiffLng As Double
         Dim bWestEast As Boolean
         Dim dRad As Double
         Dim bErrOnRoot As Boolean
@@ -82,8 +82,8 @@ Public Class clsNavcalc
             ' NoriesMP returns minutes and uses its own fixed flattening, not dFlatCoef. Dividing
             ' by 60 gives the meridional-parts difference in degrees, which matches the longitude
             ' difference from Mod180.
-            dNbNMpLat = (NoriesMP(dL2) - NoriesMP(dL1)) / 60
-            dDiffMP = Abs(dL2 - dL1)   'Difference in latitude
+            dDiffMP = (NoriesMP(dL2) - NoriesMP(dL1)) / 60
+            dDiffLat = Abs(dL2 - dL1)   'Difference in latitude
             dDiffLng = clsMath.Mod180(dG2 - dG1)  'Difference in Longitude
             If bWestEast Then
                 ' This is PI/2 radians, turned into 90 degrees below. Quadr_Azim counts an equal
@@ -92,34 +92,34 @@ Public Class clsNavcalc
                 dCRS = PI / 2
                 ' The departure in degrees of longitude is scaled by cos(latitude) and 60 minutes
                 ' per degree. For example, 10 degrees at latitude 60 gives 10 * 0.5 * 60 = 300.
-                dDist = Abs(dDiffLng * Cos(dL1 * 0.017453292519943295)) * 60
+                dDist = Abs(dDiffLng * Cos(dL1 * clsMath.DR)) * 60
             Else
                 ' Atan returns a course between -90 and 90 degrees. Quadr_Azim restores the
                 ' quadrant from the two positions.
-                dCRS = Atan(dDiffLng / dNbNMpLat)
+                dCRS = Atan(dDiffLng / dDiffMP)
                 ' Distance = latitude difference / cos(course), at 60 per degree. For example, 1
                 ' degree on course 60 gives 1 / 0.5 * 60 = 120.
-                dDist = Abs(dDiffMP / Cos(dCRS)) * 60
+                dDist = Abs(dDiffLat / Cos(dCRS)) * 60
             End If
-            dCRS = dCRS * 57.29577951308232
+            dCRS = dCRS * clsMath.RD
             dCRS = Quadr_Azim(dCRS, dL1, dG1, dL2, dG2)
             sErrMsg = ""
             Return True
         End If
 
-        mdFctFlat_c = dFlatCoef
-        mdFctSemi_d = dSemiDiam
+        mdFctFlatCoef = dFlatCoef
+        mdFctSemiDiam = dSemiDiam
 
         If bWestEast Then
             dCRS = PI / 2
-            dDist = Abs(clsMath.Mod180(dG2 - dG1) * 0.017453292519943295 * dRad * Cos(dL1 * 0.017453292519943295))
+            dDist = Abs(clsMath.Mod180(dG2 - dG1) * clsMath.DR * dRad * Cos(dL1 * clsMath.DR))
         Else
             ' This first estimate uses the spherical Mercator formula with the semi-major axis as
             ' radius. The root searches below correct it for the ellipsoid.
-            dCRS = Atan(clsMath.Mod180(dG2 - dG1) * 0.017453292519943295 / (Log(Tan(PI / 4 + dL2 * 0.017453292519943295 / 2)) - Log(Tan(PI / 4 + dL1 * 0.017453292519943295 / 2))))
-            dDist = Abs((dL2 * 0.017453292519943295 - dL1 * 0.017453292519943295) * dRad / Cos(dCRS))
+            dCRS = Atan(clsMath.Mod180(dG2 - dG1) * clsMath.DR / (Log(Tan(PI / 4 + dL2 * clsMath.DR / 2)) - Log(Tan(PI / 4 + dL1 * clsMath.DR / 2))))
+            dDist = Abs((dL2 * clsMath.DR - dL1 * clsMath.DR) * dRad / Cos(dCRS))
         End If
-        dCRS = dCRS * 57.29577951308232
+        dCRS = dCRS * clsMath.RD
         dCRS = Quadr_Azim(dCRS, dL1, dG1, dL2, dG2)
 
         If bWestEast Then
@@ -154,7 +154,7 @@ Public Class clsNavcalc
 
     End Function
 
-    Dim mdFctFlat_c, mdFctSemi_d As Double
+    Dim mdFctFlatCoef, mdFctSemiDiam As Double
     Dim mdFctLng1, mdFctCourse, mdFctLat1 As Double
     Dim mdFctDistance, mdFctLng2, mdFctLat2 As Double
 
@@ -168,7 +168,7 @@ Public Class clsNavcalc
         Dim dL2_temp, dG2_temp As Double
         Dim sErrMsg As String = ""
 
-        Rhumb2(mdFctLat1, mdFctLng1, mdFctCourse, x, dL2_temp, dG2_temp, sErrMsg, mdFctFlat_c, mdFctSemi_d, False, False, True)
+        Rhumb2(mdFctLat1, mdFctLng1, mdFctCourse, x, dL2_temp, dG2_temp, sErrMsg, mdFctFlatCoef, mdFctSemiDiam, False, False, True)
         If IsCrossing180thMeridian(mdFctLng2, dG2_temp) Then
             ' Across the 180th meridian, the plain difference of the two longitudes would be near
             ' ±360, so the sum is used as the residual there.
@@ -187,7 +187,7 @@ Public Class clsNavcalc
         ' With IsSpecialNoCalcLong2 set, Rhumb2 leaves mdFctLng2 untouched and only the arrival
         ' latitude is compared. The course is already fixed, so the distance is matched on
         ' latitude alone.
-        Rhumb2(mdFctLat1, mdFctLng1, mdFctCourse, x, dL2_temp, mdFctLng2, sErrMsg, mdFctFlat_c, mdFctSemi_d, False, True, False)
+        Rhumb2(mdFctLat1, mdFctLng1, mdFctCourse, x, dL2_temp, mdFctLng2, sErrMsg, mdFctFlatCoef, mdFctSemiDiam, False, True, False)
         FctDistNoLng = dL2_temp - mdFctLat2
 
     End Function
@@ -200,7 +200,7 @@ Public Class clsNavcalc
         Dim dG2_temp As Double
         Dim sErrMsg As String = ""
 
-        Rhumb2(mdFctLat1, mdFctLng1, x, mdFctDistance, mdFctLat2, dG2_temp, sErrMsg, mdFctFlat_c, mdFctSemi_d, True, False, False)
+        Rhumb2(mdFctLat1, mdFctLng1, x, mdFctDistance, mdFctLat2, dG2_temp, sErrMsg, mdFctFlatCoef, mdFctSemiDiam, True, False, False)
         If IsCrossing180thMeridian(mdFctLng2, dG2_temp) Then
             FctCRS = dG2_temp + mdFctLng2
         Else
@@ -258,8 +258,8 @@ Public Class clsNavcalc
             Return False
         End If
 
-        Dim dLatMu, dA_param, dEt2, dNbNMpLat, dDiffLng, dDiffLat, dLatMid As Double
-        Dim dEp, dRad, dRd, dLatP2 As Double
+        Dim dLatMu, dA_param, dEt2, dDiffMP, dDiffLng, dDiffLat, dLatMid As Double
+        Dim dEp, dRad, dRd, dRm As Double
         Dim bEastWestCourse As Boolean
 
         ' Within half a degree of East or West, Tan(course) grows too large for the Mercator
@@ -272,29 +272,29 @@ Public Class clsNavcalc
 
         If dL1 = -90 Then dL1 = -89.999999
 
-        dL1 = dL1 * 0.017453292519943295
-        dG1 = dG1 * 0.017453292519943295
+        dL1 = dL1 * clsMath.DR
+        dG1 = dG1 * clsMath.DR
         ' The eccentricity comes from e^2 = 2f - f^2 with f = 1/dFlatCoef. For 298.257223560493,
         ' e^2 = 0.0066944 and e = 0.08182.
         dEp = Sqrt(2 / dFlatCoef - 1 / dFlatCoef / dFlatCoef)
         ' A sphere given as 1.0E+100 yields about 1.4E-50 here, which is set to exactly 0.
-        If dEp < 0.00000000001 Then dEp = 0
+        If dEp < clsMath.Zero Then dEp = 0
         dRad = dSemiDiam   'Earth radius in the East/West direction
         dEt2 = dEp * dEp
         dA_param = 1 - dEt2 * Sin(dL1) * Sin(dL1)
         ' This is the meridian radius of curvature, M = a(1 - e^2)/(1 - e^2 sin^2 lat1)^1.5, taken
         ' at the departure latitude.
-        dLatP2 = dRad * (1 - dEt2) / (dA_param ^ 1.5) 'Earth radius in the North/South direction
+        dRm = dRad * (1 - dEt2) / (dA_param ^ 1.5) 'Earth radius in the North/South direction
         ' This is a first-order arrival latitude in radians: lat1 + distance * cos(course) / M.
-        dLatMu = dL1 + dDist * Cos(dCRS * 0.017453292519943295) / dLatP2
+        dLatMu = dL1 + dDist * Cos(dCRS * clsMath.DR) / dRm
 
         If bEastWestCourse = True Then 'Course close to East or West
             If IsSpecialNoCalcLat2 Then
                 ' In solver mode, dL2 arrives in degrees as the imposed latitude and is not
                 ' recomputed.
-                dLatMu = dL2 * 0.017453292519943295
+                dLatMu = dL2 * clsMath.DR
             Else
-                dL2 = dLatMu * 57.29577951308232
+                dL2 = dLatMu * clsMath.RD
             End If
 
             If IsSpecialNoCalcLong2 = False Then
@@ -303,11 +303,11 @@ Public Class clsNavcalc
                 'Radius of Earth curvature in the East/West direction
                 dRd = dRad / Sqrt(dA_param)
                 If dCRS = 90 Or dCRS = 270 Then
-                    dG2 = clsMath.Mod180((dG1 + dDist * Sin(dCRS * 0.017453292519943295) / dRd / Cos(dL1)) * 57.29577951308232)
+                    dG2 = clsMath.Mod180((dG1 + dDist * Sin(dCRS * clsMath.DR) / dRd / Cos(dL1)) * clsMath.RD)
                 Else
                     ' Off exact East/West, the longitude step is dLat * tan(course) * M / (N
                     ' cos(mid latitude)).
-                    dG2 = clsMath.Mod180((dG1 + (dLatMu - dL1) * Tan(dCRS * 0.017453292519943295) * dLatP2 / dRd / Cos(dLatMid)) * 57.29577951308232)
+                    dG2 = clsMath.Mod180((dG1 + (dLatMu - dL1) * Tan(dCRS * clsMath.DR) * dRm / dRd / Cos(dLatMid)) * clsMath.RD)
                 End If
             End If
             sErrMsg = ""
@@ -319,11 +319,11 @@ Public Class clsNavcalc
         If IsSpecialNoCalcLat2 Then
             ' The imposed latitude is converted in place. The caller's variable is therefore
             ' changed to radians here and back to degrees at the end.
-            dL2 = dL2 * 0.017453292519943295
+            dL2 = dL2 * clsMath.DR
         Else
             ' The first-order latitude is corrected by a series in e^2, with coefficients 1 - 3/4
             ' e^2 and 3/8 e^2.
-            dL2 = dL1 + dLatP2 / dRad / (1 - dEt2) * ((1 - 0.75 * dEt2) * (dLatMu - dL1) + 0.375 * dEt2 * (Sin(2 * dLatMu) - Sin(2 * dL1)))
+            dL2 = dL1 + dRm / dRad / (1 - dEt2) * ((1 - 0.75 * dEt2) * (dLatMu - dL1) + 0.375 * dEt2 * (Sin(2 * dLatMu) - Sin(2 * dL1)))
         End If
 
         'Track crossing a pole
@@ -340,15 +340,15 @@ Public Class clsNavcalc
         If dFlatCoef > 1000 Then
             ' dL1 and dG1 were converted to radians above, so they are converted back for the
             ' degree-based spherical formulas.
-            dL1 = dL1 * 57.29577951308232
-            dG1 = dG1 * 57.29577951308232
-            dDiffLat = dDist / 60 * Cos(dCRS * 0.017453292519943295) 'Difference in latitude
+            dL1 = dL1 * clsMath.RD
+            dG1 = dG1 * clsMath.RD
+            dDiffLat = dDist / 60 * Cos(dCRS * clsMath.DR) 'Difference in latitude
             dL2 = dL1 + dDiffLat
             If bEastWestCourse = True Then
-                dDiffLng = dDist / 60 * Sin(dCRS * 0.017453292519943295) / Cos(dL1 * 0.017453292519943295)
+                dDiffLng = dDist / 60 * Sin(dCRS * clsMath.DR) / Cos(dL1 * clsMath.DR)
             Else
-                dNbNMpLat = (NoriesMP(dL2) - NoriesMP(dL1)) / 60
-                dDiffLng = Tan(dCRS * 0.017453292519943295) * dNbNMpLat
+                dDiffMP = (NoriesMP(dL2) - NoriesMP(dL1)) / 60
+                dDiffLng = Tan(dCRS * clsMath.DR) * dDiffMP
             End If
             dG2 = clsMath.Mod180(dG1 + dDiffLng)
             sErrMsg = ""
@@ -359,13 +359,13 @@ Public Class clsNavcalc
         If IsSpecialNoCalcLong2 = False Then
             ' This is the ellipsoidal Mercator relation: dLong = tan(course) * (psi2 - psi1),
             ' where psi = ln tan(PI/4 + lat/2) + e/2 ln((1 - e sin lat)/(1 + e sin lat)).
-            dG2 = dG1 + Tan(dCRS * 0.017453292519943295) * _
+            dG2 = dG1 + Tan(dCRS * clsMath.DR) * _
                     (Log(Tan(PI / 4 + dL2 / 2)) + dEp / 2 * Log((1 - dEp * Sin(dL2)) / (1 + dEp * Sin(dL2))) - _
                     Log(Tan(PI / 4 + dL1 / 2)) - dEp / 2 * Log((1 - dEp * Sin(dL1)) / (1 + dEp * Sin(dL1))))
-            dG2 = clsMath.Mod180(dG2 * 57.29577951308232)
+            dG2 = clsMath.Mod180(dG2 * clsMath.RD)
         End If
         ' dL2 stays in radians until this point.
-        dL2 = dL2 * 57.29577951308232
+        dL2 = dL2 * clsMath.RD
 
         sErrMsg = ""
         Return True
@@ -444,7 +444,7 @@ Public Class clsNavcalc
             Return False
         End If
 
-        Dim dDiffLng, dNbNMpLat As Double
+        Dim dDiffLng, dDiffMP As Double
         Dim bWestEast As Boolean
 
         If dCRS > 89.5 And dCRS < 90.5 Or dCRS > 269.5 And dCRS < 270.5 Then
@@ -457,8 +457,8 @@ Public Class clsNavcalc
 
         dRad = dSemiDiam
 
-        mdFctFlat_c = dFlatCoef
-        mdFctSemi_d = dSemiDiam
+        mdFctFlatCoef = dFlatCoef
+        mdFctSemiDiam = dSemiDiam
         mdFctLat1 = dL1
         mdFctLng1 = dG1
         mdFctLng2 = dG2
@@ -467,7 +467,7 @@ Public Class clsNavcalc
         If dCRS = 90 Or dCRS = 270 Then  'East West course
             dL2 = dL1
             If dFlatCoef > 1000 Then
-                dDist = Abs(clsMath.Mod180(dG2 - dG1) * 60 * Cos(dL1 * 0.017453292519943295))
+                dDist = Abs(clsMath.Mod180(dG2 - dG1) * 60 * Cos(dL1 * clsMath.DR))
             Else
                 ' The caller's dDist is the starting guess, with a step of 10 and up to 100
                 ' iterations.
@@ -481,22 +481,22 @@ Public Class clsNavcalc
         ' mdFctCourse and mdFctLat1 were stored above, before dCRS and dL1 are turned into radians
         ' here. The residual functions pass them to Rhumb2, which expects degrees, so this order
         ' must be kept.
-        dCRS = dCRS * 0.017453292519943295
-        dL1 = dL1 * 0.017453292519943295
+        dCRS = dCRS * clsMath.DR
+        dL1 = dL1 * clsMath.DR
 
         If bWestEast Then
             ' Near East/West the distance is the departure divided by sin(course). dL1 and dCRS
             ' are in radians here.
-            dDist = Abs(clsMath.Mod180(dG2 - dG1) * 0.017453292519943295 * dRad * Cos(dL1) / Sin(dCRS))
+            dDist = Abs(clsMath.Mod180(dG2 - dG1) * clsMath.DR * dRad * Cos(dL1) / Sin(dCRS))
             dL2 = dL1 + dDist / dRad * Cos(dCRS)
         Else
             ' This is the inverse spherical Mercator: lat2 = 2 atan(exp(psi1 + dLong/tan(course)))
             ' - PI/2.
-            dL2 = 2 * Atan(Exp((clsMath.Mod180(dG2 - dG1) * 0.017453292519943295 + Tan(dCRS) * Log(Tan(PI / 4 + dL1 / 2))) / Tan(dCRS))) - PI / 2
+            dL2 = 2 * Atan(Exp((clsMath.Mod180(dG2 - dG1) * clsMath.DR + Tan(dCRS) * Log(Tan(PI / 4 + dL1 / 2))) / Tan(dCRS))) - PI / 2
             dDist = Abs((dL2 - dL1) * dRad / Cos(dCRS))
         End If
 
-        dL2 = dL2 * 57.29577951308232
+        dL2 = dL2 * clsMath.RD
         ' An arrival within 1E-06 degree of a pole is rejected.
         If Abs(Abs(dL2) - 90) < 0.000001 Then
             dL2 = 0
@@ -509,16 +509,16 @@ Public Class clsNavcalc
         If dFlatCoef > 1000 Then
             If bWestEast Then
                 dDist = Abs(clsMath.Mod180(dG2 - dG1) * 60 * Cos(dL1) / Sin(dCRS))
-                dL2 = dL1 * 57.29577951308232 + dDist / 60 * Cos(dCRS)
+                dL2 = dL1 * clsMath.RD + dDist / 60 * Cos(dCRS)
             Else
                 dDiffLng = clsMath.Mod180(dG2 - dG1)  'Difference in Longitude
                 ' dLong/tan(course) is the meridional-parts difference in degrees. The next line
                 ' converts it to minutes, as NoriesMP expects.
-                dNbNMpLat = dDiffLng / Tan(dCRS) 'Difference in meridional parts (in degrees)
-                mdFctMPtoFind = 60 * dNbNMpLat + NoriesMP(dL1 * 57.29577951308232)
+                dDiffMP = dDiffLng / Tan(dCRS) 'Difference in meridional parts (in degrees)
+                mdFctMPtoFind = 60 * dDiffMP + NoriesMP(dL1 * clsMath.RD)
                 ' The search starts from the latitude estimated above, within -90 to 90.
                 dL2 = clsMath.RootAuto(AddressOf FctMP, dL2, 0.1, -90, 90, True)
-                dDist = Abs((dL2 - dL1 * 57.29577951308232) * 60 / Cos(dCRS))
+                dDist = Abs((dL2 - dL1 * clsMath.RD) * 60 / Cos(dCRS))
             End If
             Return True
         End If
@@ -545,7 +545,7 @@ Public Class clsNavcalc
 
         ' x is imposed as the arrival latitude and the distance is held fixed. The residual is the
         ' longitude mismatch.
-        Rhumb2(mdFctLat1, mdFctLng1, mdFctCourse, mdFctDistance, x, dG2_temp, sErrMsg, mdFctFlat_c, mdFctSemi_d, True, False, True)
+        Rhumb2(mdFctLat1, mdFctLng1, mdFctCourse, mdFctDistance, x, dG2_temp, sErrMsg, mdFctFlatCoef, mdFctSemiDiam, True, False, True)
         If IsCrossing180thMeridian(mdFctLng2, dG2_temp) Then
             FctLat2 = dG2_temp + mdFctLng2
         Else
@@ -625,7 +625,7 @@ Public Class clsNavcalc
                               ByRef dCSRL_StartLng As Double, ByRef dCSRL_EndLng As Double, _
                               ByRef sErrMsg As String) As Boolean
 
-        Dim dLat1, dC_max, dDiffCrs, dEp, dLatVertGeocentric As Double
+        Dim dLat1, dC_max, dDiffLng, dEp, dLatVertGeocentric As Double
         Dim bErrOnRoot As Boolean
         Dim dCSCrsRL, dLatVert90 As Double
 
@@ -674,39 +674,39 @@ Public Class clsNavcalc
                     dC_max = dLatMax    'Max latitude
                     ' Spherical estimate: cos(dLong) = tan(latDep)/tan(latMax). For example, 30
                     ' and 45 give arccos(0.577) = 54.7 degrees, taken toward the arrival.
-                    dDiffCrs = Abs(clsMath.Arccos(Tan(dLatDep * 0.017453292519943295) / Tan(dC_max * 0.017453292519943295)) * 57.29577951308232) * Pos_g1g2(dLngDep, dLngArr)
-                    dCSRL_StartLng = clsMath.Mod180(dLngDep + dDiffCrs)     'First estimate of the longitude where the rhumb line starts
+                    dDiffLng = Abs(clsMath.Arccos(Tan(dLatDep * clsMath.DR) / Tan(dC_max * clsMath.DR)) * clsMath.RD) * Pos_g1g2(dLngDep, dLngArr)
+                    dCSRL_StartLng = clsMath.Mod180(dLngDep + dDiffLng)     'First estimate of the longitude where the rhumb line starts
 
                     ' The same estimate is made from the arrival, measured back toward the
                     ' departure.
-                    dDiffCrs = Abs(clsMath.Arccos(Tan(dLatArr * 0.017453292519943295) / Tan(dC_max * 0.017453292519943295)) * 57.29577951308232) * Pos_g1g2(dLngArr, dLngDep)
-                    dCSRL_EndLng = clsMath.Mod180(dLngArr + dDiffCrs)         'First estimate of the longitude where the rhumb line ends
+                    dDiffLng = Abs(clsMath.Arccos(Tan(dLatArr * clsMath.DR) / Tan(dC_max * clsMath.DR)) * clsMath.RD) * Pos_g1g2(dLngArr, dLngDep)
+                    dCSRL_EndLng = clsMath.Mod180(dLngArr + dDiffLng)         'First estimate of the longitude where the rhumb line ends
 
                     'Set the global parameters needed for the refinement of the longitudes
                     dEp = Sqrt(2 / dFlatCoef - 1 / dFlatCoef / dFlatCoef)     'Earth eccentricity
-                    If dEp < 0.00000000001 Then dEp = 0
+                    If dEp < clsMath.Zero Then dEp = 0
                     mdFctOneEp2 = 1 - dEp * dEp
                     ' The searches below work in geocentric radians, and Mu needs mdFctOneEp2 from
                     ' the line above.
-                    mdFctLatVx = GeocentricLat(dC_max, dFlatCoef) * 0.017453292519943295 'Geocentric latitude (in rad)
-                    mdFctLat1 = GeocentricLat(dLatDep, dFlatCoef) * 0.017453292519943295 'Geocentric latitude (in rad)
-                    mdFctLng1 = dLngDep * 0.017453292519943295
-                    dCSRL_StartLng = dCSRL_StartLng * 0.017453292519943295
+                    mdFctLatVx = GeocentricLat(dC_max, dFlatCoef) * clsMath.DR 'Geocentric latitude (in rad)
+                    mdFctLat1 = GeocentricLat(dLatDep, dFlatCoef) * clsMath.DR 'Geocentric latitude (in rad)
+                    mdFctLng1 = dLngDep * clsMath.DR
+                    dCSRL_StartLng = dCSRL_StartLng * clsMath.DR
                     If Sign(dLatDep) = Sign(dC_max) Then
                         dCSRL_StartLng = clsMath.RootAuto(AddressOf FctStartLngRL1, dCSRL_StartLng, 0.002, -PI, PI, True)
                     Else
                         dCSRL_StartLng = clsMath.RootAuto(AddressOf FctStartLngRL2, dCSRL_StartLng, 0.002, -PI, PI, True)
                     End If
-                    dCSRL_StartLng = dCSRL_StartLng * 57.29577951308232
+                    dCSRL_StartLng = dCSRL_StartLng * clsMath.RD
 
                     ' Mu and Lambda overwrite mdFctLatVx, so it is set again before the second
                     ' search.
-                    mdFctLatVx = GeocentricLat(dC_max, dFlatCoef) * 0.017453292519943295 'Geocentric latitude (in rad)
-                    mdFctLat2 = GeocentricLat(dLatArr, dFlatCoef) * 0.017453292519943295 'Geocentric latitude (in rad)
-                    mdFctLng2 = dLngArr * 0.017453292519943295
-                    dCSRL_EndLng = dCSRL_EndLng * 0.017453292519943295
+                    mdFctLatVx = GeocentricLat(dC_max, dFlatCoef) * clsMath.DR 'Geocentric latitude (in rad)
+                    mdFctLat2 = GeocentricLat(dLatArr, dFlatCoef) * clsMath.DR 'Geocentric latitude (in rad)
+                    mdFctLng2 = dLngArr * clsMath.DR
+                    dCSRL_EndLng = dCSRL_EndLng * clsMath.DR
                     dCSRL_EndLng = clsMath.RootAuto(AddressOf FctEndLngRL, dCSRL_EndLng, 0.002, -PI, PI, True)
-                    dCSRL_EndLng = dCSRL_EndLng * 57.29577951308232
+                    dCSRL_EndLng = dCSRL_EndLng * clsMath.RD
 
                     ' The start of the rhumb-line leg is passed as the vertex of the first arc.
                     dCSDistGC1 = GCdist(dLatDep, dLngDep, dC_max, dCSRL_StartLng, dC_max, dCSRL_StartLng, dFlatCoef, dSemiDiam)
@@ -765,7 +765,7 @@ Public Class clsNavcalc
                 objSumDistWP.DefaultValue = 0.0
                 objWaypoints.Columns.Add(objTotalDistToGo)
 
-            Catch exThread As System.Exception
+            Catch ex As System.Exception
                 sErrMsg = "Cannot create the table to hold the great circle intermediate waypoints"
                 Return False
             End Try
@@ -777,7 +777,7 @@ Public Class clsNavcalc
                 dLatRLMiddleD = GeocentricLat(dLatMax, dFlatCoef)
                 ' This is the tangent of the geocentric colatitude of the maximum latitude. It
                 ' serves as Beta for both arcs, whose vertex lies on that parallel.
-                dLatRLMiddle = Tan(0.017453292519943295 * (90 * Sign(dLatRLMiddleD) - dLatRLMiddleD))
+                dLatRLMiddle = Tan(clsMath.DR * (90 * Sign(dLatRLMiddleD) - dLatRLMiddleD))
 
                 If Not GCstep(dLatDep, dLngDep, dLatMax, dCSRL_StartLng, dLatMax, dCSRL_StartLng, dLatRLMiddle, dFlatCoef, dSemiDiam, dLngInterv, objWaypoints, sErrMsg) Then
                     sErrMsg = "Error when computing the first great circle intermediate waypoints"
@@ -832,10 +832,10 @@ Public Class clsNavcalc
 
         ' Compute the length for the period of the geodetic curve
         dEp = Sqrt(2 / dFlatCoef - 1 / dFlatCoef / dFlatCoef)
-        If dEp < 0.00000000001 Then dEp = 0
+        If dEp < clsMath.Zero Then dEp = 0
         mdFctOneEp2 = 1 - dEp * dEp
 
-        dLatVertGeocentric = GeocentricLat(dLatVert, dFlatCoef) * 0.017453292519943295
+        dLatVertGeocentric = GeocentricLat(dLatVert, dFlatCoef) * clsMath.DR
         ' This is the longitude period of the geodetic curve. On a sphere FctLambda is 1, so
         ' Lambda is 1 and the period is 360.
         dPeriodGeodeticCurve = 360 / Lambda(dLatVertGeocentric, dLatVertGeocentric)
@@ -1061,11 +1061,11 @@ SuiteCalcs:
         Dim dFlatInv As Double         ' Invert Flat coeff for code readability
         Dim dDiffLat, dDiffLng As Double       ' Half differences in latitude and longitude
         Dim dLatMid As Double       ' Middle latitude
-        Dim dSin_d As Double    ' Arc in radians
+        Dim dArcRad As Double    ' Arc in radians
         Dim d_arc_best As Double     ' Arc in minutes
         Dim dr_a As Double
         Dim dCorr_sphe As Double     ' Correction for the ellipsoid
-        Dim dFirstDistance As Double
+        Dim dDiamMax As Double
         Dim dMedian As Double
 
         If IsLatEqual(La, Lb) And IsLngEqual(Ga, Gb) Then
@@ -1074,14 +1074,14 @@ SuiteCalcs:
         End If
 
         ' 180 * 60 / PI gives the minutes of arc in one radian.
-        dFirstDistance = 3437.7467707849396      'Minutes of arc in one radian
+        dDiamMax = 3437.7467707849396      'Minutes of arc in one radian
         dFlatInv = 1 / FlatCoef    'Invert of the flattening
-        dDiffLat = (Lb - La) / 2 * 0.017453292519943295              'Half-difference
-        If Abs(dDiffLat) < 0.00000000001 Then dDiffLat = Sign(dDiffLat) * 0.000000001     'No complete convergence when difference Lat is 0
-        dLatMid = (La + Lb) / 2 * 0.017453292519943295    'Half-sum
-        If Abs(dLatMid) < 0.00000000001 Then dLatMid = 0.00000000001
-        dDiffLng = clsMath.Mod180(Gb - Ga) / 2 * 0.017453292519943295
-        If Abs(dDiffLng) < 0.00000000001 Then dDiffLng = 0.00000000001
+        dDiffLat = (Lb - La) / 2 * clsMath.DR              'Half-difference
+        If Abs(dDiffLat) < clsMath.Zero Then dDiffLat = Sign(dDiffLat) * 0.000000001     'No complete convergence when difference Lat is 0
+        dLatMid = (La + Lb) / 2 * clsMath.DR    'Half-sum
+        If Abs(dLatMid) < clsMath.Zero Then dLatMid = clsMath.Zero
+        dDiffLng = clsMath.Mod180(Gb - Ga) / 2 * clsMath.DR
+        If Abs(dDiffLng) < clsMath.Zero Then dDiffLng = clsMath.Zero
 
         ' dMedian and dr_a come from Napier's analogies: the half-sum and half-difference of the
         ' triangle angles at the two positions.
@@ -1090,20 +1090,19 @@ SuiteCalcs:
 
         ' Spherical arc
         d_arc_best = 6875.493541569878 * Abs(Atan(Cos(dMedian) / Cos(dr_a) / Tan(dLatMid)))
-        ' This holds the arc in radians, not its sine.
-        dSin_d = d_arc_best / dFirstDistance
+        dArcRad = d_arc_best / dDiamMax
 
         ' Correction for the ellipsoid
-        dCorr_sphe = dFirstDistance * dFlatInv / 2 * (3 * Sin(dSin_d) - dSin_d) _
-                    * (Sin(dLatMid) ^ 2 * Cos(dDiffLat) ^ 2) / Cos(dSin_d / 2) ^ 2 _
-                    - dFirstDistance * dFlatInv / 2 * (3 * Sin(dSin_d) + dSin_d) _
-                    * (Cos(dLatMid) ^ 2 * Sin(dDiffLat) ^ 2) / Sin(dSin_d / 2) ^ 2
+        dCorr_sphe = dDiamMax * dFlatInv / 2 * (3 * Sin(dArcRad) - dArcRad) _
+                    * (Sin(dLatMid) ^ 2 * Cos(dDiffLat) ^ 2) / Cos(dArcRad / 2) ^ 2 _
+                    - dDiamMax * dFlatInv / 2 * (3 * Sin(dArcRad) + dArcRad) _
+                    * (Cos(dLatMid) ^ 2 * Sin(dDiffLat) ^ 2) / Sin(dArcRad / 2) ^ 2
 
         d_arc_best = d_arc_best + dCorr_sphe
 
         ' Minutes of arc are scaled to the units of SemiDiam. For example, 3437.7468 minutes (one
         ' radian) becomes 3443.918 with the WGS84 value.
-        GCdist = d_arc_best * SemiDiam / dFirstDistance
+        GCdist = d_arc_best * SemiDiam / dDiamMax
 
     End Function
 
@@ -1193,10 +1192,10 @@ SuiteCalcs:
         ' Outside |x| <= tangent of either colatitude, Arccos is undefined. The last value plus
         ' 1E-13 is returned so the search still gets a number.
         If Abs(x / mdFctLat2) <= 1 And Abs(x / mdFctLat1) <= 1 Then
-            mdFctBetaLast = clsMath.Mod180(mdFctLng2 - mdFctLng1 - 57.29577951308232 * Pos_g1g2(mdFctLngVx, mdFctLng2) _
+            mdFctBetaLast = clsMath.Mod180(mdFctLng2 - mdFctLng1 - clsMath.RD * Pos_g1g2(mdFctLngVx, mdFctLng2) _
                 * (clsMath.Arccos(x / mdFctLat2) - mdFctEp2 * x / Sqrt(1 + x * x) _
                 * Atan(Sqrt((mdFctLat2 * mdFctLat2 - x * x) / (1 + x * x)))) _
-                + 57.29577951308232 * Pos_g1g2(mdFctLngVx, mdFctLng1) _
+                + clsMath.RD * Pos_g1g2(mdFctLngVx, mdFctLng1) _
                 * (clsMath.Arccos(x / mdFctLat1) - mdFctEp2 * x / Sqrt(1 + x * x) _
                 * Atan(Sqrt((mdFctLat1 * mdFctLat1 - x * x) / (1 + x * x)))))
 
@@ -1300,17 +1299,17 @@ SuiteCalcs:
         ' Compute the Earth eccentricity from the flattening coefficient of the ellipsoid
         '  SQRT(2/FlatCoef - 1/FlatCoef^2)
         mdFctEp2 = Sqrt(2 / FlatCoef - 1 / FlatCoef / FlatCoef)
-        If mdFctEp2 < 0.00000000001 Then mdFctEp2 = 0
+        If mdFctEp2 < clsMath.Zero Then mdFctEp2 = 0
         mdFctEp2 = mdFctEp2 * mdFctEp2 / 2
         mdFctOneEp2 = 1 - mdFctEp2 * 2
 
         ' Compute difference in longitude and latitude.
-        dDiffLat = (L2 - L1) / 2 * 0.017453292519943295              'Half-difference
-        If Abs(dDiffLat) < 0.00000000001 Then dDiffLat = Sign(dDiffLat) * 0.000000001     'No complete convergence when difference Lat is 0
-        dLatMid = (L1 + L2) / 2 * 0.017453292519943295    'Half-sum
-        If Abs(dLatMid) < 0.00000000001 Then dLatMid = 0.00000000001
-        dDiffLng = clsMath.Mod180(G2 - G1) / 2 * 0.017453292519943295
-        If Abs(dDiffLng) < 0.00000000001 Then dDiffLng = 0.00000000001
+        dDiffLat = (L2 - L1) / 2 * clsMath.DR              'Half-difference
+        If Abs(dDiffLat) < clsMath.Zero Then dDiffLat = Sign(dDiffLat) * 0.000000001     'No complete convergence when difference Lat is 0
+        dLatMid = (L1 + L2) / 2 * clsMath.DR    'Half-sum
+        If Abs(dLatMid) < clsMath.Zero Then dLatMid = clsMath.Zero
+        dDiffLng = clsMath.Mod180(G2 - G1) / 2 * clsMath.DR
+        If Abs(dDiffLng) < clsMath.Zero Then dDiffLng = clsMath.Zero
 
         ' Spherical estimate of the vertex
         dMedian = Abs(Atan(Cos(dDiffLat) / Sin(dLatMid) / Tan(dDiffLng)))
@@ -1319,11 +1318,11 @@ SuiteCalcs:
         dLatPlus90 = dMedian + dr_a * CDbl(IIf(Abs(L1) > Abs(L2), 1.0, -1.0))
         ' Spherical Clairaut relation: cos(latV) = cos(L1) * sin(angle at the track). The sign
         ' comes from the position farther from the equator.
-        Lv = Abs(clsMath.Arccos(Cos(L1 * 0.017453292519943295) * Sin(dLatPlus90))) * CDbl(IIf(Abs(L1) > Abs(L2), Sign(L1), Sign(L2)))
+        Lv = Abs(clsMath.Arccos(Cos(L1 * clsMath.DR) * Sin(dLatPlus90))) * CDbl(IIf(Abs(L1) > Abs(L2), Sign(L1), Sign(L2)))
         ' From tan(L1) = tan(latV) cos(dLong), the vertex lies toward G2 when the angle is under
         ' 90 degrees and away from it otherwise.
-        dDiffLng = Abs(clsMath.Arccos(Tan(L1 * 0.017453292519943295) / Tan(Lv)) * 57.29577951308232) * CDbl(IIf(dLatPlus90 < PI / 2, Pos_g1g2(G1, G2), Pos_g1g2(G2, G1)))
-        Lv = Lv * 57.29577951308232
+        dDiffLng = Abs(clsMath.Arccos(Tan(L1 * clsMath.DR) / Tan(Lv)) * clsMath.RD) * CDbl(IIf(dLatPlus90 < PI / 2, Pos_g1g2(G1, G2), Pos_g1g2(G2, G1)))
+        Lv = Lv * clsMath.RD
         Gv = clsMath.Mod180(G1 + dDiffLng)
         ' This is 90 degrees of longitude from the vertex, which is the spherical equator
         ' crossing.
@@ -1338,9 +1337,9 @@ SuiteCalcs:
         If L2 = 0 Then L2 = 0.0000001
 
         ' Tangents of the colatitudes and first estimate of Beta
-        dTanCoLat1 = Tan((90 * Sign(L1) - L1) * 0.017453292519943295)
-        dTanCoLat2 = Tan((90 * Sign(L2) - L2) * 0.017453292519943295)
-        Beta = dTanCoLat1 * Cos(0.017453292519943295 * clsMath.Mod180(Pos_g1g2(Gv, G1) * (G1 - Gv)))
+        dTanCoLat1 = Tan((90 * Sign(L1) - L1) * clsMath.DR)
+        dTanCoLat2 = Tan((90 * Sign(L2) - L2) * clsMath.DR)
+        Beta = dTanCoLat1 * Cos(clsMath.DR * clsMath.Mod180(Pos_g1g2(Gv, G1) * (G1 - Gv)))
 
         mdFctLat1 = dTanCoLat1
         mdFctLat2 = dTanCoLat2
@@ -1358,32 +1357,32 @@ SuiteCalcs:
                             Double.MaxValue, False, 1.0E-08, 750, False, bBetaError, sErrMsg)
             If bBetaError Then
                 ' The root search failed: solve a non linear system for the vertex
-                mdFctLat1 = L1 * 0.017453292519943295         'Geocentric latitude (in radians)
-                mdFctLat2 = L2 * 0.017453292519943295         'Geocentric latitude (in radians)
-                mdFctLng1 = G1 * 0.017453292519943295
-                mdFctLng2 = G2 * 0.017453292519943295
+                mdFctLat1 = L1 * clsMath.DR         'Geocentric latitude (in radians)
+                mdFctLat2 = L2 * clsMath.DR         'Geocentric latitude (in radians)
+                mdFctLng1 = G1 * clsMath.DR
+                mdFctLng2 = G2 * clsMath.DR
                 ' This is the longitude span from the vertex to the equator crossing, 90 on a
                 ' sphere.
-                Dim dPeriod As Double = 90 / (Lambda(Lv * 0.017453292519943295, Lv * 0.017453292519943295))
+                Dim dPeriod As Double = 90 / (Lambda(Lv * clsMath.DR, Lv * clsMath.DR))
 
                 If Sign(L1) = Sign(L2) Then
                     ' Only indices 1 and 2 of the parameter array are used.
-                    dParamsVertexModel(1) = Lv * 0.017453292519943295
-                    dParamsVertexModel(2) = Gv * 0.017453292519943295
+                    dParamsVertexModel(1) = Lv * clsMath.DR
+                    dParamsVertexModel(2) = Gv * clsMath.DR
 
                     clsMath.NonlinearSys(AddressOf FctVertexGv, dParamsVertexModel)
 
                 ElseIf Pos_g1g2(clsMath.Mod180(dGv90 - dPeriod), G1) = G2EastG1 And Pos_g1g2(clsMath.Mod180(dGv90 + dPeriod), G1) = G2WestG1 And _
                        Pos_g1g2(clsMath.Mod180(dGv90 - dPeriod), G2) = G2EastG1 And Pos_g1g2(clsMath.Mod180(dGv90 + dPeriod), G2) = G2WestG1 Then
 
-                    dParamsVertexModel(1) = Abs(Lv) * Sign(dGv90) * 0.017453292519943295
-                    dParamsVertexModel(2) = dGv90 * 0.017453292519943295
+                    dParamsVertexModel(1) = Abs(Lv) * Sign(dGv90) * clsMath.DR
+                    dParamsVertexModel(2) = dGv90 * clsMath.DR
 
                     clsMath.NonlinearSys(AddressOf FctVertexGknot, dParamsVertexModel)
 
                 Else
-                    dParamsVertexModel(1) = Lv * 0.017453292519943295
-                    dParamsVertexModel(2) = Gv * 0.017453292519943295
+                    dParamsVertexModel(1) = Lv * clsMath.DR
+                    dParamsVertexModel(2) = Gv * clsMath.DR
 
                     clsMath.NonlinearSys(AddressOf FctVertexGknotGv, dParamsVertexModel)
                 End If
@@ -1398,12 +1397,12 @@ SuiteCalcs:
 
         ' The vertex longitude is taken from Beta, using the same expression as FctBeta, including
         ' the e^2/2 correction term.
-        Gv = clsMath.Mod180(G1 - 57.29577951308232 * Pos_g1g2(Gv, G1) _
+        Gv = clsMath.Mod180(G1 - clsMath.RD * Pos_g1g2(Gv, G1) _
             * (clsMath.Arccos(Beta / dTanCoLat1) - mdFctEp2 * Beta / Sqrt(1 + Beta * Beta) _
             * Atan(Sqrt((dTanCoLat1 * dTanCoLat1 - Beta * Beta) / (1 + Beta * Beta)))))
 
         ' Geocentric Vertex Latitude from Beta
-        Lv = 90 * Sign(Beta) - 57.29577951308232 * Atan(Beta)
+        Lv = 90 * Sign(Beta) - clsMath.RD * Atan(Beta)
 
         ' Convert Geocentric Vertex latitude to Geodetic Vertex latitude
         Lv = GeodeticLat(Lv, FlatCoef)
@@ -1436,7 +1435,7 @@ SuiteCalcs:
             LambdaParam = mdFctLambdaLast + 0.0000000000001
         Else
             If Abs(mdFctBt / x) <= 1 Then
-                mdFctLambdaLast = clsMath.Mod180(mdFctLng1 - mdFctLngVx - 57.29577951308232 * Pos_g1g2(mdFctLngVx, mdFctLng1) * (clsMath.Arccos(mdFctBt / x) - mdFctEp2 * mdFctBt / Sqrt(1 + mdFctBt * mdFctBt) _
+                mdFctLambdaLast = clsMath.Mod180(mdFctLng1 - mdFctLngVx - clsMath.RD * Pos_g1g2(mdFctLngVx, mdFctLng1) * (clsMath.Arccos(mdFctBt / x) - mdFctEp2 * mdFctBt / Sqrt(1 + mdFctBt * mdFctBt) _
                     * Atan(Sqrt((x * x - mdFctBt * mdFctBt) / (1 + mdFctBt * mdFctBt)))))
                 LambdaParam = mdFctLambdaLast
             Else
@@ -1487,7 +1486,7 @@ SuiteCalcs:
                           ByRef GClatError As Boolean) As Double
 
         Dim dEp, dLatRad, dLng_x180, dLatGC, dPeriod180 As Double
-        Dim dLat_localle, dStartStep, dLngG2, dLngG2Temp, dLatG2, dResDist As Double
+        Dim dTanCoLat, dStartStep, dLngG2, dLngG2Temp, dLatG2, dCrsG2 As Double
         Dim bErrCRS As Boolean
         Dim sErrMsg As String = ""
 
@@ -1495,16 +1494,16 @@ SuiteCalcs:
 
         ' Earth eccentricity
         dEp = Sqrt(2 / FlatCoef - 1 / FlatCoef / FlatCoef)
-        If dEp < 0.00000000001 Then dEp = 0
+        If dEp < clsMath.Zero Then dEp = 0
         mdFctEp2 = dEp * dEp / 2
         mdFctOneEp2 = 1 - dEp * dEp
 
         ' Spherical estimate of the latitude
-        dLatRad = GeocentricLat(CDbl(Lv), FlatCoef) * 0.017453292519943295      'Converts latitude in radians
-        dLng_x180 = clsMath.Mod180(Gv - Gi) * 0.017453292519943295      'Diff longitude in radians
+        dLatRad = GeocentricLat(CDbl(Lv), FlatCoef) * clsMath.DR      'Converts latitude in radians
+        dLng_x180 = clsMath.Mod180(Gv - Gi) * clsMath.DR      'Diff longitude in radians
         ' Spherical estimate: tan(lat) = cos(dLong from vertex) * tan(latV). For example, latV 45
         ' at dLong 60 gives atan(0.5) = 26.57 degrees.
-        dLatGC = Abs(57.29577951308232 * Atan(Cos(dLng_x180) * Tan(dLatRad)))
+        dLatGC = Abs(clsMath.RD * Atan(Cos(dLng_x180) * Tan(dLatRad)))
         dPeriod180 = 90 / Lambda(dLatRad, dLatRad)
 
         ' Within one period on either side of the vertex, the point is in the vertex's hemisphere.
@@ -1515,14 +1514,14 @@ SuiteCalcs:
         End If
         ' Within 0.0003 degree of the vertex latitude, the point is taken as the vertex. The
         ' course is then due East or West and the input Lv is returned.
-        If Abs(dLatGC - dLatRad * 57.29577951308232) < 0.0003 Then
+        If Abs(dLatGC - dLatRad * clsMath.RD) < 0.0003 Then
             dCRS = CDbl(IIf(Pos_g1g2(G1, G2) = G2EastG1, 90.0, 270.0))
             Return CDbl(Lv)
         End If
 
-        If Abs(dLatGC) < 0.00000000001 Then dLatGC = 0.00000000001     'To avoid a division by 0
+        If Abs(dLatGC) < clsMath.Zero Then dLatGC = clsMath.Zero     'To avoid a division by 0
         ' Tangent of the colatitude
-        dLat_localle = Tan((90 * Sign(dLatGC) - dLatGC) * 0.017453292519943295)
+        dTanCoLat = Tan((90 * Sign(dLatGC) - dLatGC) * clsMath.DR)
 
         ' Refinement on the ellipsoid
         If FlatCoef <> 1.0E+100 Then
@@ -1531,23 +1530,23 @@ SuiteCalcs:
             mdFctBt = Beta
             ' The tangent of the colatitude grows without bound toward the equator, so the
             ' starting step is scaled with it there.
-            If Abs(dLat_localle) < 28 Then
+            If Abs(dTanCoLat) < 28 Then
                 dStartStep = 0.01
-            ElseIf Abs(dLat_localle) < 57 Then
-                dStartStep = Abs(0.5 * dLat_localle)
+            ElseIf Abs(dTanCoLat) < 57 Then
+                dStartStep = Abs(0.5 * dTanCoLat)
             Else
-                dStartStep = Abs(3 * dLat_localle)
+                dStartStep = Abs(3 * dTanCoLat)
             End If
 
             'syntax: RootAuto(fct, StartX, Step, FctRangeMin, FctRangeMax, bIsPeriodic, [Optional] Eps_Nume, [Optional] MaxIter, [Optional] bRedoAutoOnEpsError)
-            dLat_localle = clsMath.RootAuto(AddressOf LambdaParam, dLat_localle, dStartStep, -1.0E+10, 1.0E+10, True, 1.0E-08, 500, False, GClatError, sErrMsg)
+            dTanCoLat = clsMath.RootAuto(AddressOf LambdaParam, dTanCoLat, dStartStep, -1.0E+10, 1.0E+10, True, 1.0E-08, 500, False, GClatError, sErrMsg)
             ' On failure, GClatError is set and 0 is returned. GCstep then marks the row with 999.
             If GClatError Then
                 Return 0.0
             End If
 
             ' Latitude of the Great-Circle
-            dLatGC = 90 * Sign(dLat_localle) - 57.29577951308232 * Atan(dLat_localle)
+            dLatGC = 90 * Sign(dTanCoLat) - clsMath.RD * Atan(dTanCoLat)
 
         End If
 
@@ -1557,16 +1556,16 @@ SuiteCalcs:
         If dCRS <> -999 Then    'Course of the great circle at the computed position
             ' This gives the acute course angle from Beta and the local colatitude tangent, with
             ' the e^2/2 factor. The quadrant is resolved below.
-            dCRS = Abs(57.29577951308232 * Atan(Beta * Sqrt((dLat_localle * dLat_localle + 1) / (dLat_localle * dLat_localle - Beta * Beta)) _
-                * (1 - mdFctEp2 * dLat_localle * dLat_localle / (1 + dLat_localle * dLat_localle))))
+            dCRS = Abs(clsMath.RD * Atan(Beta * Sqrt((dTanCoLat * dTanCoLat + 1) / (dTanCoLat * dTanCoLat - Beta * Beta)) _
+                * (1 - mdFctEp2 * dTanCoLat * dTanCoLat / (1 + dTanCoLat * dTanCoLat))))
             ' A step of 0.00027777 degree, about 1/3600, toward G2 gives a second point for the
             ' direction.
             dLngG2 = 0.00027777 * Pos_g1g2(G1, G2)
             dLngG2Temp = clsMath.Mod180(Gi + dLngG2)
             ' -999 makes the nested call skip its own course, so the recursion stops after one
             ' level.
-            dResDist = -999
-            dLatG2 = GClat(dLngG2Temp, Lv, Gv, Beta, FlatCoef, 0, 0, dResDist, bErrCRS)
+            dCrsG2 = -999
+            dLatG2 = GClat(dLngG2Temp, Lv, Gv, Beta, FlatCoef, 0, 0, dCrsG2, bErrCRS)
             dCRS = Quadr_Azim(dCRS, dLatGC, Gi, dLatG2, dLngG2Temp)
         End If
 
@@ -1590,7 +1589,7 @@ SuiteCalcs:
         Dim EpSphe As Double
         Dim dFlat As Double = 0.003407561378664163
         EpSphe = Sqrt(2 * dFlat - dFlat * dFlat)    'Eccentricity
-        Lat = Lat * 0.017453292519943295
+        Lat = Lat * clsMath.DR
 
         ' Log(10) * Log10(t) is ln(t). The series in e^2 is subtracted from the spherical term. At
         ' latitude 60 this gives about 4527.35 - 20.26 - 0.03 = 4507 minutes.
@@ -1779,9 +1778,9 @@ SuiteCalcs:
 
         ' Equal longitudes, or longitudes exactly 180 apart, return -1.
         If dG2 > dG1 And dG2 < dG1 + 180 Then
-            Return 1
+            Return G2EastG1
         Else
-            Return -1
+            Return G2WestG1
         End If
 
     End Function
@@ -1810,10 +1809,10 @@ SuiteCalcs:
         ' Compute the Earth eccentricity from the Flattening coefficient of the ellipsoid
         '  SQRT(2/FlatCoef - 1/FlatCoef^2)
         Ep = Sqrt(2 / FlatCoef - 1 / FlatCoef / FlatCoef)
-        If Ep < 0.00000000001 Then Ep = 0
+        If Ep < clsMath.Zero Then Ep = 0
 
         ' tan(geodetic) = tan(geocentric)/(1 - e^2). With e = 0 the latitude is unchanged.
-        Return Atan(Tan(l * 0.017453292519943295) / (1 - Ep * Ep)) * 57.29577951308232
+        Return Atan(Tan(l * clsMath.DR) / (1 - Ep * Ep)) * clsMath.RD
 
     End Function
 
@@ -1841,12 +1840,10 @@ SuiteCalcs:
         ' Compute the Earth eccentricity from the Flattening coefficient of the ellipsoid
         '  SQRT(2/FlatCoef - 1/FlatCoef^2)
         Ep = Sqrt(2 / FlatCoef - 1 / FlatCoef / FlatCoef)
-        If Ep < 0.00000000001 Then Ep = 0
+        If Ep < clsMath.Zero Then Ep = 0
 
         ' tan(geocentric) = (1 - e^2) tan(geodetic). For WGS84, 45 degrees gives about 44.81.
-        Dim Rivo_l As Double = Atan(Tan(l * 0.017453292519943295) * (1 - Ep * Ep)) * 57.29577951308232
-
-        Return Rivo_l
+        Return Atan(Tan(l * clsMath.DR) * (1 - Ep * Ep)) * clsMath.RD
 
     End Function
 
