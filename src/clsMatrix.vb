@@ -83,9 +83,9 @@ Public Class clsMatrix
     ''' product of the pivots, negated once per row swap.
     ''' </summary>
     Public Overloads Shared Function InvertMatrix(ByRef m_A(,) As Double, ByRef m_B(,) As Double, ByRef Det As Double) As Boolean
-        Dim NbRowCol As Short, nCol As Short, DetLoc As Double
-        Dim iRow As Short, unCol As Short, Controle As Short, Dl As Double
-        Dim AEpi As Double, ACont As Double
+        Dim NbRowCol As Short, nCol As Short, Factor As Double
+        Dim iRow As Short, unCol As Short, iPivot As Short, Dl As Double
+        Dim ACont As Double
         Try
             NbRowCol = m_A.GetUpperBound(0)
             ' When the bounds differ nothing is written and Det keeps the caller's value.
@@ -101,23 +101,23 @@ Public Class clsMatrix
                     ' The last column has no rows below it, so no pivot search or swap is made for
                     ' it.
                     If unCol <> NbRowCol Then
-                        Controle = unCol
+                        iPivot = unCol
                         ACont = Math.Abs(m_A(unCol, unCol))
                         For iRow = unCol + 1 To NbRowCol
                             ' The strict comparison keeps the earliest row when several have the
                             ' same magnitude.
                             If ACont < Math.Abs(m_A(iRow, unCol)) Then
-                                Controle = iRow
+                                iPivot = iRow
                                 ACont = Math.Abs(m_A(iRow, unCol))
                             End If
                         Next iRow
-                        If Controle <> unCol Then
+                        If iPivot <> unCol Then
                             For nCol = 1 To NbRowCol
-                                Dl = m_A(Controle, nCol)
-                                m_A(Controle, nCol) = m_A(unCol, nCol)
+                                Dl = m_A(iPivot, nCol)
+                                m_A(iPivot, nCol) = m_A(unCol, nCol)
                                 m_A(unCol, nCol) = Dl
-                                Dl = m_B(Controle, nCol)
-                                m_B(Controle, nCol) = m_B(unCol, nCol)
+                                Dl = m_B(iPivot, nCol)
+                                m_B(iPivot, nCol) = m_B(unCol, nCol)
                                 m_B(unCol, nCol) = Dl
                             Next nCol
                             Det = -Det
@@ -136,14 +136,14 @@ Public Class clsMatrix
                             m_B(unCol, nCol) = m_B(unCol, nCol) / ACont
                         Next nCol
                         ' Every other row, above and below, is cleared in this column, so no back
-                        ' substitution follows. DetLoc is read first because the update overwrites
+                        ' substitution follows. Factor is read first because the update overwrites
                         ' m_A(iRow, unCol).
                         For iRow = 1 To NbRowCol
-                            DetLoc = m_A(iRow, unCol)
+                            Factor = m_A(iRow, unCol)
                             If iRow <> unCol Then
                                 For nCol = 1 To NbRowCol
-                                    m_A(iRow, nCol) = m_A(iRow, nCol) - DetLoc * m_A(unCol, nCol)
-                                    m_B(iRow, nCol) = m_B(iRow, nCol) - DetLoc * m_B(unCol, nCol)
+                                    m_A(iRow, nCol) = m_A(iRow, nCol) - Factor * m_A(unCol, nCol)
+                                    m_B(iRow, nCol) = m_B(iRow, nCol) - Factor * m_B(unCol, nCol)
                                 Next nCol
                             End If
                         Next iRow
@@ -166,8 +166,8 @@ Public Class clsMatrix
     Public Shared Function InvertMatrixTS(ByRef m_A(,) As Double) As Boolean
         'Triangular matrix inversion (Superior matrix)
         'The input matrix contains the results of the triangular matrix decomposition
-        Dim NbRowCol As Short, iRow As Short, nCol As Short, AEpila As Double, n As Short
-        Dim Controle As Short
+        Dim NbRowCol As Short, iRow As Short, nCol As Short, Sum As Double
+        Dim k As Short
         Try
             NbRowCol = m_A.GetUpperBound(0)
             If NbRowCol = m_A.GetUpperBound(1) Then
@@ -181,16 +181,16 @@ Public Class clsMatrix
                             ' For nCol right of the diagonal this forms X(iRow,nCol) = -sum of
                             ' X(iRow,k)*U(k,nCol) over k from iRow to nCol-1, divided by
                             ' U(nCol,nCol), which is still the original diagonal.
-                            AEpila = 0
+                            Sum = 0
                             'Note: when iRow>nCol , the result is m_A(iRow,iRow)=0
-                            For Controle = iRow To nCol - 1
-                                AEpila = AEpila + m_A(iRow, Controle) * m_A(Controle, nCol)
-                            Next Controle
+                            For k = iRow To nCol - 1
+                                Sum = Sum + m_A(iRow, k) * m_A(k, nCol)
+                            Next k
                             If Math.Abs(m_A(nCol, nCol)) < 1.0E-08 Then
                                 InvertMatrixTS = False
                                 Exit Function
                             Else
-                                m_A(iRow, nCol) = -AEpila / m_A(nCol, nCol)
+                                m_A(iRow, nCol) = -Sum / m_A(nCol, nCol)
                             End If
                         End If
                     Next nCol
@@ -252,7 +252,7 @@ Public Class clsMatrix
     End Function
     'Multiplication of vector times matrix
     Public Shared Function MultiplyVectorMatrix(ByRef v_A() As Double, ByRef m_B(,) As Double, ByRef v_C() As Double) As Boolean
-        Dim VRigLG As Short, VColCD As Short, MColCD As Short, IRVLG As Short, ICVCD As Short
+        Dim VRigLG As Short, VColCD As Short, IRVLG As Short, ICVCD As Short
         Try
             VRigLG = v_A.GetUpperBound(0)
             VColCD = m_B.GetUpperBound(1)
@@ -325,12 +325,12 @@ Public Class clsMatrix
     ''' Only the bounds of m_A drive the loops. A smaller m_B fails part-way.
     ''' </summary>
     Public Overloads Shared Function MultiplyNumMatrix(ByRef Num As Double, ByRef m_A(,) As Double, ByRef m_B(,) As Double, Optional ByRef Vector As Boolean = False)
-        Dim iRow As Short, nCol As Short, MRigCD As Short, MRigLG As Short, MColCD As Short, MColLG As Short
+        Dim iRow As Short, nCol As Short, nColA As Short, nRowA As Short
         Try
-            MRigLG = m_A.GetUpperBound(0)
-            MRigCD = m_A.GetUpperBound(1)
-            For iRow = 1 To MRigLG
-                For nCol = 1 To MRigCD
+            nRowA = m_A.GetUpperBound(0)
+            nColA = m_A.GetUpperBound(1)
+            For iRow = 1 To nRowA
+                For nCol = 1 To nColA
                     m_B(iRow, nCol) = Num * m_A(iRow, nCol)
                 Next nCol
             Next iRow
@@ -354,7 +354,7 @@ Public Class clsMatrix
     End Function
     'Norm of a vector
     Public Shared Function NormVector(ByRef v_A() As Double) As Double
-        Dim Norm As Double, nCol As Short, VectColCD As Short
+        Dim Norm As Double, nCol As Short
         Try
             Norm = 0.0#
             ' Unlike the other routines this includes element 0. For {5,3,4} it gives about 7.07,
@@ -455,13 +455,13 @@ Public Class clsMatrix
     End Function
     'substraction of 2 matrices
     Public Overloads Shared Function SubstractMatrix(ByRef m_A(,) As Double, ByRef m_B(,) As Double, ByRef m_C(,) As Double) As Boolean
-        Dim iRow As Short, nCol As Short, MRigCD As Short, MRigLG As Short, MColCD As Short, MColLG As Short
+        Dim iRow As Short, nCol As Short, nRowA As Short, nColA As Short
         Try
-            MRigCD = m_A.GetUpperBound(0)
-            MRigLG = m_A.GetUpperBound(1)
-            If MRigCD = m_B.GetUpperBound(0) And MRigLG = m_B.GetUpperBound(1) Then
-                For iRow = 1 To MRigCD
-                    For nCol = 1 To MRigLG
+            nRowA = m_A.GetUpperBound(0)
+            nColA = m_A.GetUpperBound(1)
+            If nRowA = m_B.GetUpperBound(0) And nColA = m_B.GetUpperBound(1) Then
+                For iRow = 1 To nRowA
+                    For nCol = 1 To nColA
                         m_C(iRow, nCol) = m_A(iRow, nCol) - m_B(iRow, nCol)
                     Next nCol
                 Next iRow
@@ -492,14 +492,14 @@ Public Class clsMatrix
     End Function
     'Transpose of a Matrix
     Public Shared Function TransposeMatrix(ByRef m_A(,) As Double, ByRef m_B(,) As Double) As Boolean
-        Dim MRigCD As Short, iRow As Short, nCol As Short, MRigLG As Short, MColCD As Short, MColLG As Short
+        Dim nRowA As Short, iRow As Short, nCol As Short, nColA As Short
         Try
-            MRigCD = m_A.GetUpperBound(0)
-            MRigLG = m_A.GetUpperBound(1)
+            nRowA = m_A.GetUpperBound(0)
+            nColA = m_A.GetUpperBound(1)
             ' m_B must have the bounds of m_A swapped.
-            If MRigCD = m_B.GetUpperBound(1) And MRigLG = m_B.GetUpperBound(0) Then
-                For iRow = 1 To MRigCD
-                    For nCol = 1 To MRigLG
+            If nRowA = m_B.GetUpperBound(1) And nColA = m_B.GetUpperBound(0) Then
+                For iRow = 1 To nRowA
+                    For nCol = 1 To nColA
                         m_B(nCol, iRow) = m_A(iRow, nCol)
                     Next nCol
                 Next iRow
@@ -528,26 +528,24 @@ Public Class clsMatrix
     ''' mean of d.
     ''' </summary>
     Public Overloads Shared Function OverDetLeastSquare(ByRef m_A(,) As Double, ByRef v_d() As Double, ByRef v_X() As Double) As Boolean
-        Dim Mcol As Double, nRow As Short, nCol As Short, lRow As Short, lCol As Short, lowRow As Short, lowCol As Short
-        Dim lscolCD As Short, MColLG As Short, MHCD(,) As Double, MHLG(,) As Double, MDHG() As Double, MtBG() As Double
-        Dim mMem() As Double
+        Dim Mcol As Double, nRow As Short, nCol As Short, lRow As Short, lCol As Short, upRow As Short, upCol As Short
+        Dim MHCD(,) As Double, MHLG(,) As Double, MDHG() As Double, MtBG() As Double
         Try
-            lowRow = m_A.GetUpperBound(0)
-            lowCol = m_A.GetUpperBound(1)
-            ReDim MHCD(lowCol, lowRow), MHLG(lowCol, lowCol), mm_S(lowCol, lowCol), MDHG(lowCol), MtBG(lowCol)
+            upRow = m_A.GetUpperBound(0)
+            upCol = m_A.GetUpperBound(1)
+            ReDim MHCD(upCol, upRow), MHLG(upCol, upCol), mm_S(upCol, upCol), MDHG(upCol), MtBG(upCol)
             TransposeMatrix(m_A, MHCD)
             MultiplyMatrix(MHCD, m_A, MHLG)
             nRow = 1
             mm_S(1, 1) = System.Math.Sqrt(MHLG(1, 1))
-            For nCol = 2 To lowCol
+            For nCol = 2 To upCol
                 mm_S(1, nCol) = MHLG(1, nCol) / mm_S(1, 1)
             Next nCol
-            For nRow = 2 To lowCol
-                For nCol = 1 To lowCol
-                    lscolCD = nCol
-                    If lscolCD < nRow Then
+            For nRow = 2 To upCol
+                For nCol = 1 To upCol
+                    If nCol < nRow Then
                         mm_S(nRow, nCol) = 0.0#
-                    ElseIf lscolCD = nRow Then
+                    ElseIf nCol = nRow Then
                         Mcol = 0.0#
                         For lCol = 1 To nRow - 1
                             Mcol = Mcol + mm_S(lCol, nRow) * mm_S(lCol, nRow)
@@ -567,9 +565,9 @@ Public Class clsMatrix
                 Next nCol
             Next nRow
             ' A^T d is built straight from m_A, without the transpose.
-            For nCol = 1 To lowCol
+            For nCol = 1 To upCol
                 Mcol = 0
-                For nRow = 1 To lowRow
+                For nRow = 1 To upRow
                     Mcol = Mcol + m_A(nRow, nCol) * v_d(nRow)
                 Next nRow
                 MDHG(nCol) = Mcol
@@ -577,7 +575,7 @@ Public Class clsMatrix
             ' Forward substitution for S^T y = A^T d, reading column entries of S as the rows of
             ' S^T.
             MtBG(1) = MDHG(1) / mm_S(1, 1)
-            For nCol = 2 To lowCol
+            For nCol = 2 To upCol
                 Mcol = 0.0#
                 For lRow = 1 To nCol - 1
                     Mcol = Mcol + mm_S(lRow, nCol) * MtBG(lRow)
@@ -585,10 +583,10 @@ Public Class clsMatrix
                 MtBG(nCol) = (MDHG(nCol) - Mcol) / mm_S(nCol, nCol)
             Next nCol
             ' Back substitution for S x = y, from the last unknown upward.
-            v_X(lowCol) = MtBG(lowCol) / mm_S(lowCol, lowCol)
-            For nRow = lowCol - 1 To 1 Step -1
+            v_X(upCol) = MtBG(upCol) / mm_S(upCol, upCol)
+            For nRow = upCol - 1 To 1 Step -1
                 Mcol = 0.0#
-                For nCol = nRow + 1 To lowCol
+                For nCol = nRow + 1 To upCol
                     Mcol = Mcol + mm_S(nRow, nCol) * v_X(nCol)
                 Next nCol
                 v_X(nRow) = (MtBG(nRow) - Mcol) / mm_S(nRow, nRow)
@@ -599,9 +597,8 @@ Public Class clsMatrix
         End Try
     End Function
     'Other form of the ordinary least square method
-    'CALL: OverdeterLeastSquare(A, b, x, m_TriangS)
+    'CALL: OverDetLeastSquare(A, b, x, m_TriangS)
     Public Overloads Shared Function OverDetLeastSquare(ByRef m_A(,) As Double, ByRef v_d() As Double, ByRef v_X() As Double, ByRef m_TriangS(,) As Double) As Boolean
-        Dim MHCD(,) As Double, MHLG(,) As Double
         ' The factor is copied only when m_TriangS has the column count as both bounds. Otherwise
         ' False is returned although v_X has been solved.
         If OverDetLeastSquare(m_A, v_d, v_X) Then
@@ -634,30 +631,30 @@ Public Class clsMatrix
     ''' mm_S holds the factor of the weighted matrix.
     ''' </summary>
     Public Overloads Shared Function OverDetLeastSquareWeighted(ByRef m_A(,) As Double, ByRef v_d() As Double, ByRef v_r() As Double, ByRef v_X() As Double, ByRef v_W() As Double) As Boolean
-        Dim MD As Double, MRdMD As Double, SnDMtRBs As Double
-        Dim NbRowLG As Short, lowRow As Short, NbColMT As Short, lowCol As Short, rRow As Short
+        Dim MD As Double, MRdMD As Double
+        Dim iRow As Short, upRow As Short, iCol As Short, upCol As Short, iIter As Short
         Dim MWHILG(,) As Double, mm_T(,) As Double, MtHCD(,) As Double, MDHG() As Double, MRLG() As Double, MtDMUN() As Double
         Try
-            lowRow = m_A.GetUpperBound(0)
-            lowCol = m_A.GetUpperBound(1)
-            ReDim MWHILG(lowRow, lowRow), mm_T(lowRow, lowCol), MtHCD(lowCol, lowRow)
-            ReDim MDHG(lowRow), MRLG(lowRow), MtDMUN(lowCol), v_W(lowRow)
-            rRow = 0
+            upRow = m_A.GetUpperBound(0)
+            upCol = m_A.GetUpperBound(1)
+            ReDim MWHILG(upRow, upRow), mm_T(upRow, upCol), MtHCD(upCol, upRow)
+            ReDim MDHG(upRow), MRLG(upRow), MtDMUN(upCol), v_W(upRow)
+            iIter = 0
             Do
                 MD = clsMath.MAD(v_r)
-                For NbRowLG = 1 To lowRow
-                    v_r(NbRowLG) = v_r(NbRowLG) / MD
-                Next NbRowLG
+                For iRow = 1 To upRow
+                    v_r(iRow) = v_r(iRow) / MD
+                Next iRow
                 'Put the biweight function into a diagonal matrix of weights
-                For NbRowLG = 1 To lowRow
-                    For NbColMT = 1 To lowRow
-                        If NbRowLG = NbColMT Then
-                            MWHILG(NbRowLG, NbColMT) = Biweight(v_r(NbRowLG))
+                For iRow = 1 To upRow
+                    For iCol = 1 To upRow
+                        If iRow = iCol Then
+                            MWHILG(iRow, iCol) = Biweight(v_r(iRow))
                         Else
-                            MWHILG(NbRowLG, NbColMT) = 0
+                            MWHILG(iRow, iCol) = 0
                         End If
-                    Next NbColMT
-                Next NbRowLG
+                    Next iCol
+                Next iRow
                 ' Square roots are taken element by element, in place. W^(1/2)A and W^(1/2)d then
                 ' lead to the weighted normal equations A^T W A x = A^T W d. Off-diagonal zeros
                 ' stay zero.
@@ -678,16 +675,16 @@ Public Class clsMatrix
                 MRdMD = NormVector(MtDMUN)
                 'Reevaluation of the residuals
                 ComputeErrVect(m_A, v_d, v_X, v_r)
-                rRow = rRow + 1
-            Loop Until MRdMD < 1.0E-03 Or rRow > 1000
-            ' rRow grows after each pass, so at most 1001 passes run. Exceeding that returns
+                iIter = iIter + 1
+            Loop Until MRdMD < 1.0E-03 Or iIter > 1000
+            ' iIter grows after each pass, so at most 1001 passes run. Exceeding that returns
             ' False, with v_X and v_r from the last pass.
-            If rRow > 1000 Then
+            If iIter > 1000 Then
                 OverDetLeastSquareWeighted = False
             Else
-                For NbRowLG = 1 To lowRow
-                    v_W(NbRowLG) = MWHILG(NbRowLG, NbRowLG)
-                Next NbRowLG
+                For iRow = 1 To upRow
+                    v_W(iRow) = MWHILG(iRow, iRow)
+                Next iRow
                 OverDetLeastSquareWeighted = True
             End If
         Catch ex As Exception
@@ -699,7 +696,7 @@ Public Class clsMatrix
     ''' was.
     ''' </summary>
     Public Overloads Shared Function OverDetLeastSquareWeighted(ByRef m_A(,) As Double, ByRef v_d() As Double, ByRef v_r() As Double, ByRef v_X() As Double, ByRef v_W() As Double, ByRef m_TriangS(,) As Double) As Boolean
-        'Copy of matrix S in AEpiMox. The matrix S is a triangular and superior matrix
+        'Copy of matrix S in m_TriangS. The matrix S is a triangular and superior matrix
         If OverDetLeastSquareWeighted(m_A, v_d, v_r, v_X, v_W) Then
             If CopyMatrix(mm_S, m_TriangS) Then
                 OverDetLeastSquareWeighted = True
@@ -711,14 +708,14 @@ Public Class clsMatrix
     'CALL: ComputeErrVect(A, b, x, r)
     Public Shared Function ComputeErrVect(ByRef m_A(,) As Double, ByRef v_d() As Double, ByRef v_X() As Double, ByRef v_r() As Double) As Boolean
         'Equation: v_r = A.v_X -v_d
-        Dim nRow As Short, nCol As Short, lowRow As Short, lowCol As Short, Mem As Double
+        Dim nRow As Short, nCol As Short, upRow As Short, upCol As Short, Mem As Double
         Try
-            lowRow = m_A.GetUpperBound(0)
-            lowCol = m_A.GetUpperBound(1)
-            If v_X.GetUpperBound(0) = lowCol And v_d.GetUpperBound(0) = lowRow And v_r.GetUpperBound(0) = lowRow Then
-                For nRow = 1 To lowRow
+            upRow = m_A.GetUpperBound(0)
+            upCol = m_A.GetUpperBound(1)
+            If v_X.GetUpperBound(0) = upCol And v_d.GetUpperBound(0) = upRow And v_r.GetUpperBound(0) = upRow Then
+                For nRow = 1 To upRow
                     Mem = 0.0#
-                    For nCol = 1 To lowCol
+                    For nCol = 1 To upCol
                         Mem = Mem + m_A(nRow, nCol) * v_X(nCol)
                     Next nCol
                     v_r(nRow) = Mem - v_d(nRow)
