@@ -403,7 +403,7 @@ Public Class clsMath
         ' Returns:      The mean value.
         Dim i As Integer
         Dim iLow As Integer = 0
-        Dim iUp As Integer = CInt(v_X.GetUpperBound(0))
+        Dim iUp As Integer = v_X.GetUpperBound(0)
         Mean = 0
         For i = iLow To iUp
             Mean += v_X(i)
@@ -418,7 +418,7 @@ Public Class clsMath
         ' Returns:      The MAD value.
         Dim i As Integer
         Dim iLow As Integer = 0
-        Dim iUp As Integer = CInt(v_X.GetUpperBound(0))
+        Dim iUp As Integer = v_X.GetUpperBound(0)
         Dim dMean As Double, dTot As Double
         dMean = Mean(v_X)
         dTot = 0
@@ -435,7 +435,7 @@ Public Class clsMath
         ' Returns:      The StDev value.
         Dim i As Integer
         Dim iLow As Integer = 0
-        Dim iUp As Integer = CInt(v_X.GetUpperBound(0))
+        Dim iUp As Integer = v_X.GetUpperBound(0)
         Dim dM As Double, dTot As Double
         dM = Mean(v_X)
         dTot = 0
@@ -456,7 +456,7 @@ Public Class clsMath
     Public Overloads Shared Function Maxi(ByRef v_X() As Double) As Double
         Dim I As Integer
         Dim iLow As Integer = 0
-        Dim iUp As Integer = CInt(v_X.GetUpperBound(0))
+        Dim iUp As Integer = v_X.GetUpperBound(0)
         Dim iPointerMax As Integer = iLow
         For I = iLow + 1 To iUp
             ' Strict comparison keeps the first of equal values. An empty array fails at v_X(0).
@@ -473,7 +473,7 @@ Public Class clsMath
     Public Overloads Shared Function Mini(ByRef v_X() As Double) As Double
         Dim I As Integer
         Dim iLow As Integer = 0
-        Dim iUp As Integer = CInt(v_X.GetUpperBound(0))
+        Dim iUp As Integer = v_X.GetUpperBound(0)
         Dim iPointerMini As Integer = iLow
         For I = iLow + 1 To iUp
             If (v_X(I) < v_X(iPointerMini)) Then iPointerMini = I
@@ -488,7 +488,7 @@ Public Class clsMath
         ' Returns:      The max value.
         Dim i As Integer
         Dim iLow As Integer = 0
-        Dim iUp As Integer = CInt(v_X.GetUpperBound(0))
+        Dim iUp As Integer = v_X.GetUpperBound(0)
         Dim iPointerMax As Integer = iLow
         For i = iLow + 1 To iUp
             If Date.Compare(v_X(i), v_X(iPointerMax)) > 0 Then iPointerMax = i
@@ -502,7 +502,7 @@ Public Class clsMath
         ' Returns:      The min value.
         Dim i As Integer
         Dim iLow As Integer = 0
-        Dim iUp As Integer = CInt(v_X.GetUpperBound(0))
+        Dim iUp As Integer = v_X.GetUpperBound(0)
         Dim iPointerMini As Integer = iLow
         For i = iLow + 1 To iUp
             If Date.Compare(v_X(i), v_X(iPointerMini)) < 0 Then iPointerMini = i
@@ -917,10 +917,9 @@ Public Class clsMath
         Dim dH As Double
         Dim dStep(n) As Double
         Dim dU(n) As Double
-        Dim dY As Double()
+        Dim dY(n) As Double
         Dim dV(n) As Double
         Dim dW(n) As Double
-        ReDim dY(n)
         Dim dZ(n) As Double
         Dim dXt(n) As Double
         Dim mA(n, n) As Double

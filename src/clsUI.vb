@@ -11,8 +11,7 @@ Public Class clsUI
     ''' </summary>
     Public Shared Function Lat_Out(ByVal Lat As Double, ByVal iNrDeci As Integer) As String
         Dim sMask As String = "00\°00\'."
-        Dim s0 As String = "0"
-        sMask = sMask & s0.PadRight(iNrDeci, Chr(48))
+        sMask = sMask & "0".PadRight(iNrDeci, "0"c)
         If Lat < 0 Then
             ' Scaling by 100 puts the minutes before the point for the mask: 123.4 prints as
             ' 01°23'.4.
@@ -28,8 +27,7 @@ Public Class clsUI
 
     Public Shared Function Long_Out(ByVal Lng As Double, ByVal iNrDeci As Integer) As String
         Dim sMask As String = "000\°00\'."
-        Dim s0 As String = "0"
-        sMask = sMask & s0.PadRight(iNrDeci, Chr(48))
+        sMask = sMask & "0".PadRight(iNrDeci, "0"c)
         ' Values above 180 are read as 0-360 east, so 350 prints as 10 W.
         If Lng > 180 Then
             Return Format(clsMath.DD_DMT(360 - Lng, iNrDeci) * 100, sMask) & " W"
