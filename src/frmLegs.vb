@@ -166,7 +166,6 @@ Partial Public Class frmLegs
     'Selects the leg that holds the POI currently selected on the map
     Friend Sub SelectPOI()
         Dim drFound() As DataRow
-        Dim gLegID As Guid
 
         If gsCurrentSelectedMapObjectName <> "" Then
             If mdsPOIs Is Nothing Then
@@ -182,8 +181,7 @@ Partial Public Class frmLegs
                 ' Exactly one match is required: a name missing from this voyage and a name used
                 ' twice in it both end in the message below.
                 If drFound.GetLength(0) = 1 Then
-                    gLegID = CType(drFound(0)("LegID"), Guid)
-                    gsCurrentSelectedLegID = gLegID.ToString
+                    gsCurrentSelectedLegID = CType(drFound(0)("LegID"), Guid).ToString
 
                     'Filter the grid on the leg of the POI
                     ugdLegs.DisplayLayout.Bands(0).ColumnFilters("ID").ClearFilterConditions()
@@ -618,16 +616,6 @@ Partial Public Class frmLegs
 
 #End Region
 
-
-
-#Region "private and public variables"
-
-#End Region
-
-#Region "Various POI related operations"
-
-#End Region
-
 #Region " POIsTAB"
 
 
@@ -846,7 +834,7 @@ Partial Public Class frmLegs
     End Sub
 
     ' Updating the POI orientation
-    Private Sub utbrOrientationPOI_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles utbrPOIOrientation.ValueChanged
+    Private Sub utbrPOIOrientation_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles utbrPOIOrientation.ValueChanged
         If mbIsUpdatingFromDB Then Exit Sub
         txtPOIOrientation.Text = utbrPOIOrientation.Value.ToString()
     End Sub
@@ -865,7 +853,7 @@ Partial Public Class frmLegs
         Call AskToConfirmPOIsEdit()
     End Sub
 
-    Private Sub cboPOIType_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Private Sub cboPOIType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                                         Handles cboPOIType.SelectedIndexChanged
         Dim sPOIName As String = ""
 
@@ -1084,8 +1072,8 @@ Partial Public Class frmLegs
         Dim SQLCECommand As SqlCeCommand
         Dim SQLCEConnexion As SqlCeConnection
         Dim SQLCEAdaptater As SqlCeDataAdapter
-        Dim dtClone As System.Data.DataSet
-        Dim drPortal As DataRow
+        Dim dsAllLegs As System.Data.DataSet
+        Dim drLeg As DataRow
 
         Dim sParallel As String
         Dim sPositioning As String
@@ -1100,7 +1088,7 @@ Partial Public Class frmLegs
         SQLCEConnexion = New SqlCeConnection
         SQLCECommand = New SqlCeCommand()
         SQLCEAdaptater = New SqlCeDataAdapter()
-        dtClone = New DataSet
+        dsAllLegs = New DataSet
         bNoError = True
         Try
 
@@ -1115,15 +1103,15 @@ Partial Public Class frmLegs
             Dim inserter As New SqlCeCommandBuilder(SQLCEAdaptater)
             SQLCEAdaptater.InsertCommand = inserter.GetInsertCommand()
 
-            SQLCEAdaptater.Fill(dtClone, "AllLegs")
+            SQLCEAdaptater.Fill(dsAllLegs, "AllLegs")
             ' An empty table writes nothing and shows no message.
-            bNoError = dtClone.Tables("AllLegs").Rows.Count >= 1
+            bNoError = dsAllLegs.Tables("AllLegs").Rows.Count >= 1
 
             If bNoError Then
 
-                For Each drPortal In dtClone.Tables("AllLegs").Rows
+                For Each drLeg In dsAllLegs.Tables("AllLegs").Rows
 
-                    With drPortal
+                    With drLeg
 
                         ' A null column is read as "" and CheckOneString returns True for it, so
                         ' it is written back as an empty string rather than staying null.
@@ -1152,12 +1140,12 @@ Partial Public Class frmLegs
                         If CheckOneString(sOther) Then .Item("Other") = sOther
 
                     End With
-                Next drPortal
+                Next drLeg
 
                 ' Fill and Update open and close the connection themselves, because it is never
                 ' opened here.
-                SQLCEAdaptater.Update(dtClone, "AllLegs")
-                dtClone.AcceptChanges()
+                SQLCEAdaptater.Update(dsAllLegs, "AllLegs")
+                dsAllLegs.AcceptChanges()
             End If
 
         Catch ex As System.Exception
@@ -1663,8 +1651,7 @@ Partial Public Class frmLegs
         ' then cleared in both branches so all legs show again.
         ugdLegs.DisplayLayout.Bands(0).ColumnFilters("ID").FilterConditions.Add(Infragistics.Win.UltraWinGrid.FilterComparisionOperator.Equals, gsCurrentSelectedLegID)
         If ugdLegs.Rows.FilteredInRowCount = 1 Then
-            Dim row As Infragistics.Win.UltraWinGrid.UltraGridRow = ugdLegs.Rows.GetRowAtVisibleIndex(1)
-            ugdLegs.ActiveRow = row
+            ugdLegs.ActiveRow = ugdLegs.Rows.GetRowAtVisibleIndex(1)
             ugdLegs.DisplayLayout.Bands(0).ColumnFilters("ID").ClearFilterConditions()
         Else
             ugdLegs.DisplayLayout.Bands(0).ColumnFilters("ID").ClearFilterConditions()
