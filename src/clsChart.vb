@@ -4,7 +4,7 @@ Public Class clsChart
     ''' Returns True only when the query runs and finds at least one POI on the voyage's legs; rows
     ''' go into the "POI" table of the caller's dsList.
     ''' </summary>
-    Friend Function ReadPOIs(ByRef dsList As DataSet, ByVal sCurrentSelectVoyageID As String, ByRef mbIsFatalErrorWhenStarting As Boolean) As Boolean
+    Friend Function ReadPOIs(ByRef dsList As DataSet, ByVal sCurrentSelectVoyageID As String, ByRef bIsFatalErrorWhenStarting As Boolean) As Boolean
         'returns TRUE when POI data can be loaded
 
         Dim cmdCommand As System.Data.SqlServerCe.SqlCeCommand
@@ -28,18 +28,18 @@ Public Class clsChart
             ReadPOIs = dsList.Tables("POI").Rows.Count > 0
 
         Catch ex As Exception
-            ' Only these two message matches set mbIsFatalErrorWhenStarting; any other error shows
+            ' Only these two message matches set bIsFatalErrorWhenStarting; any other error shows
             ' the generic warning and leaves the flag unchanged.
             If ex.Message.Contains("Access to the database file is not allowed") Then
                 MessageBox.Show("The program cannot access the database file at " & gsDBPath & vbCrLf & vbCrLf & _
                                 "Please make sure that the file is not read-only." & vbCrLf & "Note that this e-book IS NOT ABLE to run from a CD. It needs to be installed on your PC.", _
                                 "Error accessing the database", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                mbIsFatalErrorWhenStarting = True
+                bIsFatalErrorWhenStarting = True
             ElseIf ex.Message.Contains("The path is not valid") Then
                 MessageBox.Show("The program cannot find the database file at " & gsDBPath & vbCrLf & vbCrLf & _
                                 "Please make sure that the software has been setup properly." & vbCrLf & "It needs to be installed on your PC from the CD coming with the book.", _
                                 "Error accessing the database", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                mbIsFatalErrorWhenStarting = True
+                bIsFatalErrorWhenStarting = True
             Else
                 MessageBox.Show("Error reading database of POIs for chart display due to: " & vbCrLf & ex.Message, _
                                             "Error accessing the database", MessageBoxButtons.OK, MessageBoxIcon.Warning)

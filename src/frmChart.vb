@@ -66,17 +66,17 @@ Public Class frmChart
     ''' </summary>
     Private Sub frmChart_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        'STEP N°1: set the license key:
+        'Set the license key:
         ActualMap.License.SetLicenseKey("YOUR-ACTUALMAP-LICENSE-KEY")
 
         mdsPOI = New DataSet()
         mobjBL = New PPMalaccaSingapore.clsChart
         RefreshPOIList()
 
-        'STEP N°2: format map:
+        'Format map:
         FormatMap()
 
-        'STEP N°3: Add Layers:
+        'Add Layers:
         AddLayers()
 
         'set up the Zoom track bar:
@@ -87,19 +87,19 @@ Public Class frmChart
         utbZoom.Value = 726 : mapMain.MapScale = GetMapScaleFromZoom(utbZoom.Value)
 
 
-        'step N°4: go to current leg
+        'Go to current leg
         'initial display of the chart on the selected leg:
         CenterMap(gsCurrentSelectedLegID, True)
 
-        'STEP N°5: Make the panningTool button pressed:
+        'Make the panningTool button pressed:
         mapMain.MapTool = ActualMap.Windows.MapTool.Pan : toolBar.Buttons("panTool").Pushed = True
 
-        'STEP N°6: display a useful tip:
+        'Display a useful tip:
         lblChartUseTip.Text = msListOfTips(0)
 
     End Sub
 
-    Private Sub frmMain_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmChart_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
         mapMain.Refresh()
     End Sub
 
@@ -110,7 +110,7 @@ Public Class frmChart
 
         ' The flag starts False while the POIs are drawn at load, so the first click hides them.
         ' True means they are currently hidden.
-        Static mbVectorsVisible As Boolean = False
+        Static bVectorsHidden As Boolean = False
         'check if the button can be pressed: these cases:
         ' if the button clicked is among 3 pan, rule and center: push the button
         ' otherwise, do nothing
@@ -138,7 +138,7 @@ Public Class frmChart
 
         'New: For clearing all the vectors:
         If e.Button Is clearShapes Then
-            If mbVectorsVisible = True Then
+            If bVectorsHidden = True Then
                 ' Vectors are currently hidden so Display them
                 AddShapeLayers() : AddPointsLayers()
             Else
@@ -146,7 +146,7 @@ Public Class frmChart
                 RemoveShapeLayers() : RemovePointsLayers()
             End If
             mapMain.Refresh()
-            mbVectorsVisible = Not mbVectorsVisible
+            bVectorsHidden = Not bVectorsHidden
         ElseIf e.Button Is panTool Then
             mapMain.MapTool = ActualMap.Windows.MapTool.Pan
         ElseIf e.Button Is centerTool Then
@@ -261,10 +261,6 @@ Public Class frmChart
         ' This includes a bracket-ended label whose last '[' is at index 0 or missing, which makes
         ' the Substring length negative.
         Try
-            'Get the point to be identified
-            Dim dLat As Double = oPnt.Y
-            Dim dLon As Double = oPnt.X
-
             'First, try in the MapShapes layer
             If mapMain.MapShapes.Identify(oPnt, 10) Is Nothing Then
 
@@ -332,13 +328,13 @@ Public Class frmChart
 
     Friend Sub GetMapBitmap(ByVal sLegID As String, ByRef objGetBitmap As Bitmap)
         Try
-            Dim iScale As Double = mapMain.MapScale
+            Dim dScale As Double = mapMain.MapScale
             CenterMapForBitmap(sLegID, True)
             mapMain.Refresh()
             objGetBitmap = mapMain.GetBitmap(600, 375)  '375 for 4x2.5"  or  737 for 1/2Page  (600x2.725)
             ' Only the scale is put back. The map stays centred on the snapshot leg, and utbZoom
             ' is not updated for the snapshot scale.
-            mapMain.MapScale = iScale
+            mapMain.MapScale = dScale
         Catch
             ' Any failure, including a leg ID that is not a GUID, hands Nothing back to the
             ' caller.
@@ -633,7 +629,7 @@ Public Class frmChart
         'draw the chart corrections:
 
         'Get needed variables
-        Dim dLat1 As Double, dLong1 As Double, dLat2 As Double, dLong2 As Double, dBrg As Double, dDist As Double
+        Dim dLat1 As Double, dLong1 As Double, dLat2 As Double, dLong2 As Double
         Dim objNautical As New clsNavcalc
         Dim dPOIRange As Double = 0D
         Dim oDataRowCC As DataRow()
@@ -725,8 +721,8 @@ Public Class frmChart
         Dim dLat2 As Double, dLong2 As Double
         Dim oGraphicLayer As Layer
         Dim oDataRowVL As DataRow()
-        Dim sSailList As String
-        Dim sColorStar As String = ""
+        Dim sLabel As String
+        Dim sRacon As String = ""
 
         Dim objDynPoints As ActualMap.DynamicPoints
         objDynPoints = New ActualMap.DynamicPoints(ActualMap.LayerType.Default)
@@ -734,19 +730,18 @@ Public Class frmChart
         'Display the nav aids:
         oDataRowVL = mdsPOI.Tables("POI").Select("Type = 'Nav Aid'")
         If oDataRowVL.Length > 0 Then
-            Dim oGraphicAzimuth(oDataRowVL.Length - 1) As Points
             For Each oDataRow As DataRow In oDataRowVL
                 'get the POI:
                 dLat2 = clsMath.DMT_DD(CDbl(oDataRow("Latitude")) / 100)
                 dLong2 = clsMath.DMT_DD(CDbl(oDataRow("Longitude")) / 100)
-                sSailList = oDataRow("Name").ToString.Trim()
+                sLabel = oDataRow("Name").ToString.Trim()
                 ' The Racon value is added in brackets unless it is null, blank or 'none' in any
                 ' case.
                 If Not IsDBNull(oDataRow("Racon")) Then
-                    sColorStar = oDataRow("Racon").ToString.Trim()
-                    If sColorStar <> "" AndAlso sColorStar.ToLower <> "none" Then sSailList = sSailList & " [" & sColorStar & "]"
+                    sRacon = oDataRow("Racon").ToString.Trim()
+                    If sRacon <> "" AndAlso sRacon.ToLower <> "none" Then sLabel = sLabel & " [" & sRacon & "]"
                 End If
-                objDynPoints.Add(dLong2, dLat2, sSailList)
+                objDynPoints.Add(dLong2, dLat2, sLabel)
             Next
 
             oGraphicLayer = mapMain.AddLayer(objDynPoints)
@@ -776,7 +771,6 @@ Public Class frmChart
         Dim oDataRowVL As DataRow()
         oDataRowVL = mdsPOI.Tables("POI").Select("Type = 'Wreck/Danger'")
         If oDataRowVL.Length > 0 Then
-            Dim oGraphicAzimuth(oDataRowVL.Length - 1) As Points
             For Each oDataRow As DataRow In oDataRowVL
                 'get the POI:
                 dLat2 = clsMath.DMT_DD(CDbl(oDataRow("Latitude")) / 100)
@@ -813,7 +807,6 @@ Public Class frmChart
         'Display the waypoints:
         oDataRowVL = mdsPOI.Tables("POI").Select("Type = 'Waypoint'")
         If oDataRowVL.Length > 0 Then
-            Dim oGraphicAzimuth(oDataRowVL.Length - 1) As Points
             For Each oDataRow As DataRow In oDataRowVL
                 'get the POI:
                 dLat2 = clsMath.DMT_DD(CDbl(oDataRow("Latitude")) / 100)
@@ -842,11 +835,11 @@ Public Class frmChart
     Private Function GetMapScaleFromZoom(ByVal iZoomLevel As Integer) As Double
         Const iMSMax As Integer = 30000 'the maximum amount chosen
         Const iMSMin As Integer = 1200000
-        Const iMSHalf As Integer = iMSMin - iMSMax
+        Const iMSRange As Integer = iMSMin - iMSMax
         ' Zoom 0..1000 maps linearly onto scale 1:1,200,000..1:30,000, so a higher zoom gives a
         ' larger scale. Example: zoom 726 gives 30000 + 0.274 × 1170000 = 350,580, and zoom 1000
         ' gives 30,000.
-        GetMapScaleFromZoom = iMSMax + (((1000 - iZoomLevel) / 1000) * iMSHalf)
+        GetMapScaleFromZoom = iMSMax + (((1000 - iZoomLevel) / 1000) * iMSRange)
     End Function
 
     Private Function GetZoomFromMapScale(ByVal dMapScale As Double) As Integer
@@ -863,8 +856,8 @@ Public Class frmChart
     ''' </summary>
     Private Sub CheckIfHoverOnBlock(ByRef bIsBlockDisplay As Boolean)
 
-        Dim sCurrentLat As Double : sCurrentLat = CType(mdCurrentLat, Double)
-        Dim sCurrentLong As Double : sCurrentLong = CType(mdCurrentLong, Double)
+        Dim sCurrentLat As Double : sCurrentLat = mdCurrentLat
+        Dim sCurrentLong As Double : sCurrentLong = mdCurrentLong
 
         'Display W block:
         If sCurrentLat < 2.483333 AndAlso sCurrentLong > 101.533333 Then
