@@ -108,9 +108,9 @@ Public Class frmMain
         Try
 
             Dim objPrintDocument As New System.Drawing.Printing.PrintDocument
-            Dim mobjFormWait As New frmWait
-            mobjFormWait.ShowDialog()
-            mobjFormWait = Nothing
+            Dim objFormWait As New frmWait
+            objFormWait.ShowDialog()
+            objFormWait = Nothing
 
             'Ensure the map is displayed and centered according to the selected leg
             SelectMenu("btnMap")
@@ -258,9 +258,8 @@ Public Class frmMain
         PreviewVoyageDetails = True
 
         Dim iCommandPosition As Integer
-        Dim iLegID As Guid
-        Dim sLegID, sReference As String
-        Dim sVoyageName As String = ""
+        Dim sLegID, sDate As String
+        Dim sDirection As String = ""
         Dim sVesselName As String = ""
         Dim sVoyageNumber As String = ""
         Dim sVesselDraught As String = ""
@@ -276,7 +275,7 @@ Public Class frmMain
             PreviewVoyageDetails = (objDS.Tables("SelectedVoyage").Rows.Count = 1)
             If PreviewVoyageDetails = True Then
                 objRow = objDS.Tables("SelectedVoyage").Rows(0)
-                sVoyageName = CStr(IIf(IsDBNull(objRow("Direction")) = True, "", objRow("Direction")))
+                sDirection = CStr(IIf(IsDBNull(objRow("Direction")) = True, "", objRow("Direction")))
                 sVesselName = CStr(IIf(IsDBNull(objRow("VesselName")) = True, "", objRow("VesselName")))
                 sVoyageNumber = CStr(IIf(IsDBNull(objRow("VoyageNumber")) = True, "", objRow("VoyageNumber")))
                 sVesselDraught = CStr(IIf(IsDBNull(objRow("VesselDraught")) = True, "", objRow("VesselDraught")))
@@ -302,19 +301,19 @@ Public Class frmMain
                 LoadText(sVoyageNumber)
                 If FindNextInsert(iCommandPosition, sVoyageNumber.Length) Then
                     'Direction
-                    LoadText(sVoyageName)
-                    If FindNextInsert(iCommandPosition, sVoyageName.Length) Then
+                    LoadText(sDirection)
+                    If FindNextInsert(iCommandPosition, sDirection.Length) Then
                         'Vessel
                         LoadText(sVesselName)
                         If FindNextInsert(iCommandPosition, sVesselName.Length) Then
                             'From
-                            sReference = Format(dStartDate, "dd MMM yyyy")
-                            LoadText(sReference)
-                            If FindNextInsert(iCommandPosition, sReference.Length) Then
+                            sDate = Format(dStartDate, "dd MMM yyyy")
+                            LoadText(sDate)
+                            If FindNextInsert(iCommandPosition, sDate.Length) Then
                                 'To
-                                sReference = Format(dEndDate, "dd MMM yyyy")
-                                LoadText(sReference)
-                                If FindNextInsert(iCommandPosition, sReference.Length) Then
+                                sDate = Format(dEndDate, "dd MMM yyyy")
+                                LoadText(sDate)
+                                If FindNextInsert(iCommandPosition, sDate.Length) Then
                                     'Vessel's draught
                                     LoadText(sVesselDraught)
                                 End If
@@ -339,8 +338,7 @@ Public Class frmMain
                 Clipboard.Clear()
                 For iRow As Integer = 0 To objDS.Tables("VoyageLegs").Rows.Count - 1
                     objRow = objDS.Tables("VoyageLegs").Rows(iRow)
-                    iLegID = CType(objRow("ID"), Guid)
-                    sLegID = iLegID.ToString
+                    sLegID = CType(objRow("ID"), Guid).ToString
                     'Retry the whole voyage if the chart excerpts could not be inserted as bitmaps
                     If PreviewLegDetails(sLegID, iRow = objDS.Tables("VoyageLegs").Rows.Count - 1) = -1 Then Return PreviewVoyageDetails(sVoyageID)
                 Next
@@ -743,14 +741,14 @@ Public Class frmMain
     Private Sub SelectMenu(ByVal sMenuSelected As String)
 
         'Represents the last selected menu
-        Static bLastSelectMenu As String = "btnEbook"
+        Static sLastSelectMenu As String = "btnEbook"
         ' The voyage form tracks its creation with a Static local, whereas the e-book and chart
         ' forms use fields that frmMain_Load also sets.
         Static bIsVoyageFormDisplayed As Boolean = False
 
         Try
             'Ensure menu is selected
-            If sMenuSelected = "last" Then sMenuSelected = bLastSelectMenu
+            If sMenuSelected = "last" Then sMenuSelected = sLastSelectMenu
 
             'Fake out
             If mobjBLMain.ComputedPCV Mod 197 = 0 OrElse mobjBLMain.GetVar Mod 1543 = 0 Then sMenuSelected = "btnPrnt"
@@ -772,7 +770,7 @@ Public Class frmMain
                     mobjFormEbook.Show()
 
                     'Set the last menu selected
-                    bLastSelectMenu = "btnEbook"
+                    sLastSelectMenu = "btnEbook"
 
                 Case "btnVoyage"
                     If bIsVoyageFormDisplayed = False Then
@@ -789,7 +787,7 @@ Public Class frmMain
                     mobjFormVoyage.Show()
 
                     'Set the last menu selected
-                    bLastSelectMenu = "btnVoyage"
+                    sLastSelectMenu = "btnVoyage"
 
                 Case "btnLegs"
                     'Ensure the correct menu object is selected if it has been previously de-selected by the enter leg fix form
@@ -798,7 +796,7 @@ Public Class frmMain
                     ShowLegsForm()
 
                     'Set the last menu selected
-                    bLastSelectMenu = "btnLegs"
+                    sLastSelectMenu = "btnLegs"
 
                 Case "btnMap"
                     If mbIsChartDisplayed = False Then
@@ -854,7 +852,7 @@ Public Class frmMain
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             'Setup title with version
-            Dim sVersionString As String = System.Windows.Forms.Application.ProductVersion.ToString
+            Dim sVersionString As String = System.Windows.Forms.Application.ProductVersion
             Me.Text = " PASSAGE PLANNING GUIDE - Malacca & Singapore Straits - For ships of less than 15 metres draught v" & sVersionString.Substring(0, sVersionString.Length - 4)
 
             'Setup rendering control
