@@ -276,20 +276,20 @@ Public Class LegsTests
     <Test>
     Public Sub ReferenceVoyages_AreReadOnly()
         StartScreens()
-        Dim oHidden As Control() = {Legs.cmdAllConfirm, Legs.cmdAddPOI, Legs.cmdDeletePOI, Legs.cmdConfirmPOI}
+        Dim oEditControls As Control() = {Legs.cmdAllConfirm, Legs.cmdAddPOI, Legs.cmdDeletePOI, Legs.cmdConfirmPOI}
         Legs.utabLegs.Tabs("poi").Selected = True
-        Assert.IsTrue(oHidden.All(Function(oControl) Not oControl.Visible))
+        Assert.IsTrue(oEditControls.All(Function(oControl) Not oControl.Visible))
         Assert.IsTrue(Legs.lblCannotEdit.Visible)
 
         ' A voyage of the user's own may be edited, the other reference voyage may not
         gsCurrentSelectVoyageID = CopyOfEastVoyage()
         Legs.SetupFormForVoyage()
-        Assert.IsTrue(oHidden.All(Function(oControl) oControl.Visible))
+        Assert.IsTrue(oEditControls.All(Function(oControl) oControl.Visible))
         Assert.IsFalse(Legs.lblCannotEdit.Visible)
         gsCurrentSelectVoyageID = WEST_VOYAGE
         Legs.SetupFormForVoyage()
         Assert.AreEqual("West", Legs.txtDirection.Text)
-        Assert.IsTrue(oHidden.All(Function(oControl) Not oControl.Visible))
+        Assert.IsTrue(oEditControls.All(Function(oControl) Not oControl.Visible))
         Assert.IsTrue(Legs.lblCannotEdit.Visible)
         Assert.IsEmpty(mlstShown)
     End Sub

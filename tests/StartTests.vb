@@ -6,7 +6,7 @@ Imports System.Reflection
 ''' box and the e-book screen. Each Load converts the charts' limits again and the close stores the window
 ''' position, so both are put back after each test.
 ''' </summary>
-<TestFixture, Apartment(ApartmentState.STA)>
+<TestFixture>
 Public Class StartTests
     Inherits ProgramFixture
 

@@ -45,7 +45,7 @@ Public Class UITests
         ' 997: beyond 90 of latitude or 180 of longitude.
         Assert.AreEqual(997.0, clsUI.Lat_InMask("90°00'.1 S", True))
         Assert.AreEqual(997.0, clsUI.Long_InMask("181°00'.0 E", False, True))
-        Assert.AreEqual(180.0, clsUI.Long_InMask("180°00'.0 W", False, False) * -1)
+        Assert.AreEqual(-180.0, clsUI.Long_InMask("180°00'.0 W", False, False))
     End Sub
 
 End Class

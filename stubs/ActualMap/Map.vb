@@ -276,14 +276,14 @@ Namespace ActualMap.Windows
         End Sub
 
         Private Sub DrawSymbol(ByVal g As Graphics, ByVal objSymbol As Symbol, ByVal objAt As PointF, ByVal iAlpha As Integer)
-            Dim sRadius As Single = objSymbol.Size / 2.0F
+            Dim sngRadius As Single = objSymbol.Size / 2.0F
             Using objPath As New Drawing2D.GraphicsPath, objBrush As New SolidBrush(Color.FromArgb(iAlpha, objSymbol.FillColor)), objPen As New Pen(Color.FromArgb(iAlpha, objSymbol.LineColor))
                 Select Case objSymbol.PointStyle
-                    Case PointStyle.Square : objPath.AddRectangle(New RectangleF(objAt.X - sRadius, objAt.Y - sRadius, 2 * sRadius, 2 * sRadius))
-                    Case PointStyle.Diamond : objPath.AddPolygon({New PointF(objAt.X, objAt.Y - sRadius), New PointF(objAt.X + sRadius, objAt.Y), New PointF(objAt.X, objAt.Y + sRadius), New PointF(objAt.X - sRadius, objAt.Y)})
+                    Case PointStyle.Square : objPath.AddRectangle(New RectangleF(objAt.X - sngRadius, objAt.Y - sngRadius, 2 * sngRadius, 2 * sngRadius))
+                    Case PointStyle.Diamond : objPath.AddPolygon({New PointF(objAt.X, objAt.Y - sngRadius), New PointF(objAt.X + sngRadius, objAt.Y), New PointF(objAt.X, objAt.Y + sngRadius), New PointF(objAt.X - sngRadius, objAt.Y)})
                     Case PointStyle.PentagonStar
                         ' Ten corners from the top, in turn on the outer circle and the inner one
-                        objPath.AddPolygon(Enumerable.Range(0, 10).Select(Function(i) New PointF(CSng(objAt.X + If(i Mod 2 = 0, sRadius, 0.38 * sRadius) * Math.Sin(i * Math.PI / 5)), CSng(objAt.Y - If(i Mod 2 = 0, sRadius, 0.38 * sRadius) * Math.Cos(i * Math.PI / 5)))).ToArray)
+                        objPath.AddPolygon(Enumerable.Range(0, 10).Select(Function(i) New PointF(CSng(objAt.X + If(i Mod 2 = 0, sngRadius, 0.38 * sngRadius) * Math.Sin(i * Math.PI / 5)), CSng(objAt.Y - If(i Mod 2 = 0, sngRadius, 0.38 * sngRadius) * Math.Cos(i * Math.PI / 5)))).ToArray)
                 End Select
                 g.FillPath(objBrush, objPath) : g.DrawPath(objPen, objPath)
             End Using

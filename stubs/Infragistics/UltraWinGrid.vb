@@ -1,6 +1,6 @@
 ' Stand-in for the Infragistics grid (Infragistics.Win.UltraWinGrid), built on the WinForms
 ' DataGridView. The grid shows the first table of the DataSet it is given, one row per data row,
-' under a filter row when the layout asks for one; a cell shows its value through its column's
+' under a filter row; a cell shows its value through its column's
 ' Format; column filters hide the rows they leave out.
 Namespace Infragistics.Win.UltraWinGrid
 
